@@ -1,0 +1,32 @@
+Public Structure Font_Property
+    Dim Body As Font_Body_Property
+    Dim Tile As Tile_Property
+    Dim frameLine As Line_Property
+End Structure
+Public Structure Font_Body_Property
+    Dim Color As colorARGB
+    Dim Size As Single
+
+    Dim italic As Boolean
+    Dim bold As Boolean
+    Dim Underline As Boolean
+    Dim Name As String
+
+    ''' <summary>
+    ''' Kakudo is an Integer here, whereas Tile_Mark_Property and Arrow_Data hold Kakudo as Single.
+    ''' </summary>
+    Dim Kakudo As Integer
+
+    ''' <summary>
+    ''' FringeF is a separate flag from FringeWidth and FringeColor. A default value has all three
+    ''' as False or zero.
+    ''' </summary>
+    Dim FringeF As Boolean
+    Dim FringeWidth As Single
+    Dim FringeColor As colorARGB
+End Structure
+
+Public Structure Font_Back_Property_
+    Dim Tile As Tile_Property
+    Dim Line As Line_Property
+End Structure

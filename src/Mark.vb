@@ -1,0 +1,23 @@
+Public Enum enmMarkPrintType
+    Mark = 0
+    Word = 1
+    Picture = 1
+End Enum
+
+Public Structure Mark_Info
+    Dim latlon As strLatLon
+    Dim name As String
+End Structure
+
+''' <summary>
+''' Tile and WordFont are nested structures, so assigning Mark_Property copies their fields too.
+''' </summary>
+Public Structure Mark_Property
+    Dim PrintMark As enmMarkPrintType
+    Dim ShapeNumber As Short
+    Dim Tile As Tile_Property
+    Dim Line As Line_Property
+    Dim wordmark As String
+    Dim WordFont As Font_Property
+    Dim PictureNumber As Integer
+End Structure

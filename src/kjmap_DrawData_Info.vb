@@ -1,0 +1,18 @@
+Public Structure kjmap_DrawData_Info
+    Dim name As String
+    Dim description As String
+    Dim Folder As String
+    Dim shape As enmShape
+    ''' <summary>
+    ''' numofLine is kept apart from linePoint, and nothing here ties it to the array length.
+    ''' </summary>
+    Dim numofLine As Integer
+    Dim linePoint() As lineCoords_info
+    Dim Rect As strLatLonBox
+    Dim LineStyle As LineColorWidth_Info
+    Dim PolyStyle As PolyColor_Info
+End Structure
+
+Public Structure lineCoords_info
+    Dim Point() As strLatLon
+End Structure

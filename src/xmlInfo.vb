@@ -1,0 +1,15 @@
+Public Structure strMapList_Info
+    Dim name As String
+    ''' <summary>
+    ''' ここの座標系は経緯度である
+    ''' </summary>
+    Dim LatLonBox As strLatLonBox
+    Dim note As String
+End Structure
+''' <summary>
+''' This pairs an ID with a Tag, the same two fields that strTileMapData_Info carries.
+''' </summary>
+Public Structure strID_TagList_info
+    Dim ID As String
+    Dim Tag As String
+End Structure
