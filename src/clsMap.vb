@@ -122,6 +122,29 @@ Public Class clsPictureBoxDragOrWheelImageChange
     Public Function Get_LastMoveSize() As Size
         Return moveSize
     End Function
+
+    'ドラッグ中は取得しているイメージを移動量だけずらして表示する
+    Public Sub DragPicture(ByRef picMap As PictureBox, ByVal Location As Point, ByVal DownPosition As Point)
+        moveSize = New Size(Location.X - DownPosition.X, Location.Y - DownPosition.Y)
+        Dim canvas As New Bitmap(picMap.Width, picMap.Height)
+        Dim g As Graphics = Graphics.FromImage(canvas)
+        g.Clear(Color.White)
+        g.DrawImage(backCanvas, moveSize.Width, moveSize.Height)
+        g.Dispose()
+        If Not picMap.Image Is Nothing Then
+            picMap.Image.Dispose()
+        End If
+        picMap.Image = canvas
+        picMap.Refresh()
+    End Sub
+
+    '拡大率ZoomScrollでCenterLocationの地点を動かさない表示範囲を返す
+    Public Function ScreenView(ByRef ScrData As Screen_info, ByVal CenterLocation As Point, ByVal ZoomScroll As Single) As RectangleF
+        Dim P As PointF = ScrData.getSRXY(CenterLocation)
+        With ScrData.ScrView
+            Return New RectangleF(P.X - (P.X - .X) / ZoomScroll, P.Y - (P.Y - .Y) / ZoomScroll, .Width / ZoomScroll, .Height / ZoomScroll)
+        End With
+    End Function
 #End Region
 
 End Class
@@ -189,6 +212,14 @@ Public Class clsBase
         Line.ParallelLine.Interval = 0.4#
         Line.ParallelLine.Center_Line_f = False
         Line.ParallelLine.CenterLine_ParaLine_f = True
+    End Function
+    Public Shared Function DoubleLine() As Line_Property
+        DoubleLine = Line()
+        DoubleLine.ParallelLine.P_Line_f = True
+    End Function
+    Public Shared Function TripleLine() As Line_Property
+        TripleLine = DoubleLine()
+        TripleLine.ParallelLine.Center_Line_f = True
     End Function
     Public Shared Function BlancLine() As Line_Property
         BlancLine = Line()
@@ -328,6 +359,12 @@ Public Class clsBase
         SideLine.CrossLine.XLineParts0.Length = 1
     End Function
     '塗りパターン
+    Public Shared Function Tile() As Tile_Property
+        Tile.TileCode = enmTilePattern.Paint
+        Tile.Line = Line()
+        Tile.Density = 1
+        Tile.BGCOLOR.setColor(Color.White)
+    End Function
     Public Shared Function BlancTile()
         ' The function has no As clause, so it returns Object.
         Dim Tile As Tile_Property = kjmap3.clsBase.Tile
@@ -352,6 +389,9 @@ Public Class clsBase
 End Class
 Public Class clsGPX
     Private ObjData As ArrayList
+    Public Function Get_GPXFile(ByVal FileName As String, ByRef Data() As kjmap_DrawData_Info) As Boolean
+        Throw New NotImplementedException 'PLACEHOLDER
+    End Function
     Private Function readGPX(ByVal FileName As String) As Boolean
         Dim xmlRSt As New System.Xml.XmlReaderSettings()
         ' Starts with room for 101 points. Index 0 to 100 is used before the first growth.

@@ -1069,6 +1069,40 @@ Public Class clsTileMapService
         Return ff
     End Function
 
+    ''' <summary>
+    ''' 画面に入るタイルを表示する。キャッシュにないタイルはダウンロードを始め、shortageImageを返す。
+    ''' </summary>
+    Private Function TileMap_Show(ByRef TileMap As strTileMapData_Info, ByVal TranparentF As Boolean, ByVal AlphaValue As Integer, ByVal Contrast As Single, ByVal Brightness As Single, ByVal BackImageSpeed As Integer) As TileMapReturnValue
+        If TileMap.URL = "" Then Return TileMapReturnValue.NoImage
+        Dim Rect As RectangleF = ScrData.ScrRectangle
+        Dim ScrLatLonBox As New strLatLonBox(New strLatLon(spatial.Get_Reverse_XY(New PointF(Rect.Left, Rect.Top), MapData.Map)),
+                                             New strLatLon(spatial.Get_Reverse_XY(New PointF(Rect.Right, Rect.Bottom), MapData.Map)))
+        ' 256ピクセルのタイルが画面の縮尺に合うズームレベルを、解像度(1:粗～6:密)で半段ずつ増減する
+        Dim ZoomLevel As Integer = CInt(Math.Round(Math.Log(360 * ScrData.MapScreen_Scale.Width / (Rect.Width * 256), 2) + (BackImageSpeed - 4) / 2))
+        If ZoomLevel > TileMap.zoomLevelMax Then ZoomLevel = TileMap.zoomLevelMax
+        If ZoomLevel < TileMap.ZoomLevelMin OrElse Get_TileMap_Image_Number(ZoomLevel, ScrLatLonBox) > MaxTileNumber Then
+            Return TileMapReturnValue.tooMany
+        End If
+        Dim FileNum As Long
+        Dim Watchize_Data() As Watchize_Data_Info = Nothing
+        Get_TileMap_Image(TileMap, ZoomLevel, ScrLatLonBox, FileNum, Watchize_Data)
+        If FileNum <= 0 Then Return TileMapReturnValue.NoImage
+        Dim ShortageF As Boolean = False
+        For i As Integer = 0 To CInt(FileNum) - 1
+            With Watchize_Data(i)
+                If .URL = "" Then
+                    If Show_Alpha_BackImage(TranparentF, AlphaValue, Contrast, Brightness, .Fname, .LatLonBox) = False Then ShortageF = True
+                Else
+                    DownloadPng(AlphaValue, .URL, .Fname, .LatLonBox)
+                    ShortageF = True
+                End If
+            End With
+        Next
+        If ShortageF Then Return TileMapReturnValue.shortageImage
+        Return TileMapReturnValue.OK
+    End Function
+    Private Const MaxTileNumber As Integer = 150 '一度に表示するタイルの上限
+
     Private Sub DownloadPng(ByVal AlphaValue As Integer, ByVal URL As String, ByVal filename As String, ByVal TileLatLonBox As strLatLonBox)
         ' Each call makes a new client and overwrites the field. Only the most recent client stays
         ' reachable through downloadClient.
@@ -1239,7 +1273,7 @@ Public Class clsTileMapService
                     YY = JJ
                 End If
                 '相対フォルダ
-                MRYpath = tmpFolderName & "\" & Mid(TileMap.URL, InStr(TileMap.URL, "//") + 2).Replace("/", "\")
+                MRYpath = System.IO.Path.Combine(tmpFolderName, Mid(TileMap.URL, InStr(TileMap.URL, "//") + 2).Replace("/", "\"))
                 Dim tupp As String = MRYpath
                 'キャッシュフォルダ
                 Select Case TileMap.XYZOrder

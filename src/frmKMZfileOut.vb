@@ -50,6 +50,10 @@ Public Class frmKMZfileOut
         Return MyBase.ShowDialog(owner)
     End Function
 
+    Private Sub kmlOut(ByVal TPath As String, ByVal FN As String)
+        Throw New NotImplementedException 'PLACEHOLDER
+    End Sub
+
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         If chkDataAge.CheckedItems.Count = 0 Then
             MsgBox("出力する年次を指定して下さい。", vbExclamation)

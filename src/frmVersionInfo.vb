@@ -1,0 +1,3 @@
+Public Class frmVersionInfo
+    Inherits Form
+End Class
