@@ -154,13 +154,6 @@ Partial Public Class Form1
         InitializeComponent()
     End Sub
 
-    Private Sub MapFrame_Print(ByRef g As Graphics, ByRef ScrData As Screen_info)
-    End Sub
-    Private Sub Scale_Print(ByRef g As Graphics, ByRef ScrData As Screen_info)
-    End Sub
-    Private Sub MapInformationPrint(ByVal latlon As strLatLon)
-    End Sub
-
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
