@@ -181,6 +181,10 @@ Partial Public Class Form1
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If LoadingCloseF Then Exit Sub
         My.Settings.LastUsedDetaset = ScrData(0).KJTile.TileMapID
+        ' Mono は読んだだけの既定値を空で保存するため、すべての設定を一度代入してから保存する
+        For Each p As System.Configuration.SettingsProperty In My.Settings.Properties
+            My.Settings(p.Name) = My.Settings(p.Name)
+        Next
         My.Settings.Save()
     End Sub
 

@@ -389,8 +389,25 @@ Public Class clsBase
 End Class
 Public Class clsGPX
     Private ObjData As ArrayList
+    ''' <summary>
+    ''' GPXファイルを読み込み、トラックセグメント毎に1本のラインにする
+    ''' </summary>
     Public Function Get_GPXFile(ByVal FileName As String, ByRef Data() As kjmap_DrawData_Info) As Boolean
-        Throw New NotImplementedException 'PLACEHOLDER
+        ObjData = New ArrayList
+        Get_GPXFile = readGPX(FileName)
+        ReDim Data(ObjData.Count - 1)
+        For i As Integer = 0 To ObjData.Count - 1
+            Dim P() As PointF = CType(ObjData(i), PointF())
+            With Data(i)
+                .shape = enmShape.LineShape
+                .numofLine = 1
+                ReDim .linePoint(0)
+                ReDim .linePoint(0).Point(P.Length - 1)
+                For j As Integer = 0 To P.Length - 1
+                    .linePoint(0).Point(j) = New strLatLon(P(j))
+                Next
+            End With
+        Next
     End Function
     Private Function readGPX(ByVal FileName As String) As Boolean
         Dim xmlRSt As New System.Xml.XmlReaderSettings()

@@ -50,8 +50,43 @@ Public Class frmKMZfileOut
         Return MyBase.ShowDialog(owner)
     End Function
 
+    ''' <summary>
+    ''' 出力した年次毎のjpgを画面の範囲に貼るGroundOverlayのdoc.kmlをTPathに書く
+    ''' </summary>
     Private Sub kmlOut(ByVal TPath As String, ByVal FN As String)
-        Throw New NotImplementedException 'PLACEHOLDER
+        '画面全体の範囲（地図座標は北がY小）を緯度経度にする
+        Dim Rect As RectangleF = ScrData.ScrRectangle
+        Dim NW As PointF = spatial.Get_Reverse_XY(New PointF(Rect.Left, Rect.Top), MapData.Map)
+        Dim SE As PointF = spatial.Get_Reverse_XY(New PointF(Rect.Right, Rect.Bottom), MapData.Map)
+
+        Dim xmlWSt As New System.Xml.XmlWriterSettings
+        xmlWSt.Indent = True
+        xmlWSt.Encoding = New System.Text.UTF8Encoding(False)
+        Using xWr As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(IO.Path.Combine(TPath, "doc.kml"), xmlWSt)
+            xWr.WriteStartDocument()
+            xWr.WriteStartElement("kml", "http://www.opengis.net/kml/2.2")
+            xWr.WriteStartElement("Document")
+            xWr.WriteElementString("name", IO.Path.GetFileNameWithoutExtension(FN))
+            For i As Integer = 0 To chkDataAge.Items.Count - 1
+                If chkDataAge.GetItemChecked(i) Then
+                    xWr.WriteStartElement("GroundOverlay")
+                    xWr.WriteElementString("name", CStr(chkDataAge.Items.Item(i)))
+                    xWr.WriteStartElement("Icon")
+                    xWr.WriteElementString("href", IO.Path.GetFileNameWithoutExtension(FN) & i.ToString & ".jpg")
+                    xWr.WriteEndElement()
+                    xWr.WriteStartElement("LatLonBox")
+                    xWr.WriteElementString("north", System.Xml.XmlConvert.ToString(NW.Y))
+                    xWr.WriteElementString("south", System.Xml.XmlConvert.ToString(SE.Y))
+                    xWr.WriteElementString("east", System.Xml.XmlConvert.ToString(SE.X))
+                    xWr.WriteElementString("west", System.Xml.XmlConvert.ToString(NW.X))
+                    xWr.WriteEndElement()
+                    xWr.WriteEndElement()
+                End If
+            Next
+            xWr.WriteEndElement()
+            xWr.WriteEndElement()
+            xWr.WriteEndDocument()
+        End Using
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
@@ -100,7 +135,7 @@ Public Class frmKMZfileOut
                     Dim bm As Bitmap = frm.getScrenBitMap(False)
                     ' The names keep the list index, so gaps are possible. For example, with FN
                     ' "map.kmz" and items 0 and 2 checked, the files are map0.jpg and map2.jpg.
-                    bm.Save(TPath & "\" & IO.Path.GetFileNameWithoutExtension(FN) & i.ToString & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                    bm.Save(IO.Path.Combine(TPath, IO.Path.GetFileNameWithoutExtension(FN) & i.ToString & ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 End If
 
             Next
