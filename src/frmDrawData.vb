@@ -151,7 +151,7 @@ Public Class frmDrawData
                     Case enmShape.LineShape
                         For iy = 0 To .numofLine - 1
                             With .linePoint(iy)
-                                For iii = 0 To .Point.Length - 1 - 1
+                                For iii = 0 To .Point.Length - 1
                                     str = str & .Point(iii).Latitude.ToString & vbTab & .Point(iii).Longitude.ToString & vbCrLf
                                 Next
                             End With

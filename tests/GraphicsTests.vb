@@ -170,7 +170,7 @@ Public Class GraphicsTests
                        Dim gpx As String = WriteFile(dir, "graphics_form.gpx",
                            "<gpx><trk><trkseg><trkpt lat=""" & lat & """ lon=""" & CoordAt(f, cx - 80, 0).Split(","c)(0) & """/>" &
                            "<trkpt lat=""" & lat & """ lon=""" & CoordAt(f, cx - 20, 0).Split(","c)(0) & """/></trkseg></trk></gpx>")
-                       ' オプションの点・GPXの描き方（Monoでは保存後の設定が空で読み戻されるので明示する）
+                       ' オプションの点・GPXの描き方
                        With kjmap3.My.MySettings.Default
                            .kmlPointShape = 1
                            .kmlPointSize = 12
@@ -189,14 +189,21 @@ Public Class GraphicsTests
                        Assert.Equal(Color.Yellow.ToArgb, PixelAt(f, cx + 40, cy + 40))
                        Assert.Equal(gpxC, PixelAt(f, cx - 50, cy - 40))
 
-                       ' GPXが先に読まれて項目0。チェックを外してOK
+                       ' GPXが先に読まれて項目0。緯度経度をクリップボードへ出し、チェックを外してOK
                        UI.DialogAnswers.Enqueue(Sub(w)
                                                     Dim d As frmDrawData = CType(w, frmDrawData)
                                                     d.chkFileList.SelectedIndex = 0
-                                                    d.chkFileList.SetItemChecked(0, False)
-                                                    d.BeginInvoke(Sub() d.btnOK.PerformClick())
+                                                    d.BeginInvoke(Sub()
+                                                                      d.Button1.PerformClick()
+                                                                      d.chkFileList.SetItemChecked(0, False)
+                                                                      d.btnOK.PerformClick()
+                                                                  End Sub)
                                                 End Sub)
                        f.mnuKMLView.PerformClick()
+                       ' Both points of the track, the last one too.
+                       Dim lons() As String = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+                       Assert.Equal(4, lons.Length)
+                       Assert.Equal(lat, lons(3).Split(vbTab)(0))
                        Assert.NotEqual(gpxC, PixelAt(f, cx - 50, cy - 40))
                        Assert.Equal(pointC, PixelAt(f, cx + 30, cy - 30))
                    Finally
