@@ -562,7 +562,7 @@ ChangingScreen:
     Private Sub ReadmetxtRToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReadmetxtRToolStripMenuItem.Click
         Try
             Dim p As System.Diagnostics.Process
-            p = System.Diagnostics.Process.Start(My.Application.Info.DirectoryPath & "\readme.txt")
+            p = System.Diagnostics.Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "readme.txt"))
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try

@@ -82,7 +82,7 @@ Public Class frmMapLegend
     Private Sub ComboBoxEx1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxEx1.SelectedIndexChanged
         Dim idx As Integer = ComboBoxEx1.SelectedIndex
         Dim DownloadURL As String = "http://maps.example/legend/" & mapschema(idx).filename
-        Dim LocalFilename As String = LegendFolder & "\" & mapschema(idx).filename
+        Dim LocalFilename As String = IO.Path.Combine(LegendFolder, mapschema(idx).filename)
         ' The file name comes from the downloaded list, so a name that resolves outside
         ' LegendFolder is refused.
         If IsInLegendFolder(LocalFilename) = False Then
@@ -105,7 +105,7 @@ Public Class frmMapLegend
         Try
             ' The trailing separator stops a sibling folder from matching. For example,
             ' "C:\legend2\a.png" does not start with "C:\legend\".
-            Dim baseFull As String = IO.Path.GetFullPath(LegendFolder & "\")
+            Dim baseFull As String = IO.Path.GetFullPath(LegendFolder)
             If baseFull.EndsWith(IO.Path.DirectorySeparatorChar.ToString) = False Then
                 baseFull &= IO.Path.DirectorySeparatorChar
             End If

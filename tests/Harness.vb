@@ -96,6 +96,21 @@ Public Module UI
                               End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Queues an answer for the next file dialog: under Mono it is a form whose "owner" field is the
+    ''' FileDialog, with the file-name box and the Open/Save button as private fields. The button is
+    ''' pressed after the answer returns, so a message the dialog raises is answered too.
+    ''' </summary>
+    Public Sub AnswerFile(path As String)
+        DialogAnswers.Enqueue(Sub(f)
+                                  Dim bf As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                                  Dim dlg As Object = GetField(f, "owner")
+                                  CType(GetType(FileDialog).GetField("fileNameComboBox", bf).GetValue(dlg), ComboBox).Text = path
+                                  Dim b As Button = CType(GetType(FileDialog).GetField("openSaveButton", bf).GetValue(dlg), Button)
+                                  f.BeginInvoke(Sub() b.PerformClick())
+                              End Sub)
+    End Sub
+
     Public Function GetField(obj As Object, name As String) As Object
         Return obj.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(obj)
     End Function
@@ -112,6 +127,8 @@ Public Module UI
     Public Function StartForm() As kjmap3.Form1
         DialogTexts.Clear()
         DialogAnswers.Clear()
+        ' The pointer is kept off the window, so no real mouse move reaches the panes.
+        Cursor.Position = New Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1)
         Dim f As New kjmap3.Form1()
         f.Show()
         WaitFor(Function() f.Visible AndAlso GetField(f, "picMap") IsNot Nothing)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports kjmap3
 
 ''' <summary>
@@ -13,20 +12,6 @@ Public Class MarkTests
                                      Dim d As frmMark = CType(f, frmMark)
                                      d.txtName.Text = name
                                      d.BeginInvoke(Sub() d.btnOK.PerformClick())
-                                 End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' Mono shows a file dialog as a form whose "owner" field is the FileDialog; the file-name box
-    ''' and the Open/Save button are private fields of FileDialog.
-    ''' </summary>
-    Private Shared Sub AnswerFile(path As String)
-        UI.DialogAnswers.Enqueue(Sub(f)
-                                     Dim bf As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-                                     Dim dlg As Object = f.GetType().GetField("owner", bf).GetValue(f)
-                                     CType(GetType(FileDialog).GetField("fileNameComboBox", bf).GetValue(dlg), ComboBox).Text = path
-                                     Dim b As Button = CType(GetType(FileDialog).GetField("openSaveButton", bf).GetValue(dlg), Button)
-                                     f.BeginInvoke(Sub() b.PerformClick())
                                  End Sub)
     End Sub
 

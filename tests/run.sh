@@ -13,6 +13,7 @@ trap 'bash "$root/stubs/server.sh" stop "$port"' EXIT
 runner="$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)"
 # A fresh home: a first start with no data folder, default settings, no tile cache.
 export HOME="$(mktemp -d)"
+mkdir -p "$HOME/Desktop" "$HOME/Pictures"
 export http_proxy="http://127.0.0.1:$port"
 unset no_proxy NO_PROXY
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/bin/Debug/net48/kjmap3.Tests.dll -parallel none "$@"

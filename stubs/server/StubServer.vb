@@ -11,7 +11,6 @@ Imports System.Net
 Imports System.Security
 Imports System.Text
 Imports System.Text.RegularExpressions
-Imports System.Threading
 
 Public Module StubServer
 
@@ -31,9 +30,9 @@ Public Module StubServer
         listener.Prefixes.Add("http://*:" & args(0) & "/")
         listener.Start()
         Console.WriteLine("stub server on port " & args(0) & ", data " & DataDir)
+        ' One request at a time: System.Drawing under Mono is not safe to draw from several threads.
         Do
-            Dim ctx = listener.GetContext()
-            ThreadPool.QueueUserWorkItem(AddressOf Handle, ctx)
+            Handle(listener.GetContext())
         Loop
     End Function
 
