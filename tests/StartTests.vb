@@ -50,6 +50,29 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AFailedDataCheckClosesWithItsMessageAndSavesNothing()
+        UI.Run(Sub()
+                   ' A file where the data folder should be: the folder cannot be made.
+                   Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "kjmap3")
+                   If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+                   IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(folder))
+                   IO.File.WriteAllText(folder, "")
+                   Global.kjmap3.My.Settings.LastUsedDetaset = "none"
+                   Try
+                       DialogTexts.Clear()
+                       Dim f As New Form1()
+                       f.Show()
+                       Assert.True(WaitFor(Function() f.IsDisposed OrElse Not f.Visible))
+                       Assert.Contains("を作成できなかったため、終了します", String.Join("/", DialogTexts))
+                       Assert.Equal("none", Global.kjmap3.My.Settings.LastUsedDetaset)
+                   Finally
+                       IO.File.Delete(folder)
+                       Global.kjmap3.My.Settings.LastUsedDetaset = "tokyo"
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LayoutFollowsRadioButtonsAndNumberKeys()
         UI.Run(Sub()
                    Dim f = StartForm()
