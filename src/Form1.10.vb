@@ -133,19 +133,11 @@ Partial Public Class Form1
             picMapInformationa(n) = New PictureBox With {.Visible = False, .BorderStyle = BorderStyle.FixedSingle}
             picMap(n).Controls.Add(picMapInformationa(n))
         Next
+        Dim pages() As TabPage = {TabPage0, TabPage1, TabPage2, TabPage3}
         For n As Integer = 0 To 7
             Dim y As Integer = If(n <= 3, 3, 185)
             gbKJmap(n) = New GroupBox With {.Text = If(n <= 3, "今昔マップ", "背景地図"), .Location = New Point(3, y), .Size = New Size(236, 178)}
-            Select Case n
-                Case 0 : TabPage0.Controls.Add(gbKJmap(n))
-                Case 1 : TabPage1.Controls.Add(gbKJmap(n))
-                Case 2 : TabPage2.Controls.Add(gbKJmap(n))
-                Case 3 : TabPage3.Controls.Add(gbKJmap(n))
-                Case 4 : TabPage0.Controls.Add(gbKJmap(n))
-                Case 5 : TabPage1.Controls.Add(gbKJmap(n))
-                Case 6 : TabPage2.Controls.Add(gbKJmap(n))
-                Case 7 : TabPage3.Controls.Add(gbKJmap(n))
-            End Select
+            pages(n Mod 4).Controls.Add(gbKJmap(n))
             cboMapDataSet(n) = New ComboBoxEx With {.Tag = n, .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(6, 18), .Width = 222}
             cboMapDataSetAge(n) = New ComboBoxEx With {.Tag = n, .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(6, 46), .Width = 222}
             AddHandler cboMapDataSet(n).SelectedIndexChanged, AddressOf cboMapDataSet_SelectedIndexChanged
