@@ -22,8 +22,15 @@ Public Class MarkTests
         Return New strLatLon(spatial.Get_Reverse_XY(s.getSRXY(p), md.Map))
     End Function
 
-    Private Shared Sub AddMark(f As Form1, ll As strLatLon, name As String)
-        UI.SetField(f, "ClickLatLon", ll)
+    ''' <summary>A right click on pane 0 at p, as the user opens the mark menu.</summary>
+    Private Shared Sub RightClick(f As Form1, p As Point)
+        Dim pic As PictureBox = CType(UI.GetField(f, "picMap"), PictureBox())(0)
+        UI.CallPrivate(f, "picMap_MouseUp", pic, New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
+        f.ContextMenuStrip1.Close()
+    End Sub
+
+    Private Shared Sub AddMark(f As Form1, p As Point, name As String)
+        RightClick(f, p)
         AnswerMark(name)
         f.mnuAddMark.PerformClick()
     End Sub
@@ -59,20 +66,24 @@ Public Class MarkTests
                    Assert.False(FlagAt(f, pA))
                    Assert.False(FlagAt(f, pB))
 
-                   AddMark(f, LatLonAt(f, pA), "東口, 1番")
-                   AddMark(f, LatLonAt(f, pB), "西口")
+                   AddMark(f, pA, "東口, 1番")
+                   AddMark(f, pB, "西口")
                    Assert.Equal({"東口, 1番", "西口"}, Marks(f).Select(Function(m) m.name))
                    Assert.True(FlagAt(f, pA))
                    Assert.True(FlagAt(f, pB))
 
-                   UI.SetField(f, "NearMark", 0)
-                   f.mnuEditMark.Enabled = True
+                   ' Edit and delete are offered only when a mark lies a few pixels from the click.
+                   RightClick(f, New Point(pA.X + 40, pA.Y))
+                   Assert.False(f.mnuEditMark.Enabled)
+                   Assert.False(f.mnuDeleteMark.Enabled)
+                   RightClick(f, New Point(pA.X + 3, pA.Y - 2))
+                   Assert.True(f.mnuEditMark.Enabled)
                    AnswerMark("東口広場")
                    f.mnuEditMark.PerformClick()
                    Assert.Equal("東口広場", Marks(f)(0).name)
                    Assert.Equal(LatLonAt(f, pA).Latitude, Marks(f)(0).latlon.Latitude)
 
-                   f.mnuDeleteMark.Enabled = True
+                   Assert.True(f.mnuDeleteMark.Enabled)
                    UI.Answer(DialogResult.Yes)
                    f.mnuDeleteMark.PerformClick()
                    Assert.Equal({"西口"}, Marks(f).Select(Function(m) m.name))
