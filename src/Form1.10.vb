@@ -209,6 +209,14 @@ Partial Public Class Form1
             Case mousePointingSituations.down
                 'クリックした地点の標高
                 txtAltitude.Text = getGSIaltitude(New strLatLon(Get_Reverse_XY(ScrData(n).getSRXY(e.Location), MapData.Map)))
+                '写真マーカーのクリックでサムネイルを固定し、次のクリックで解除して消す
+                If picLockF Then
+                    picLockF = False
+                    selectingFileNumber = -1
+                    picThumbsClear()
+                Else
+                    picLockF = (selectingFileNumber <> -1)
+                End If
         End Select
         mousePointingSituation = mousePointingSituations.up
 

@@ -552,6 +552,7 @@ Partial Public Class Form1
 
         'すべてのプロパティIDの取得
         Dim propItems() As Integer = bmp.PropertyIdList
+        exifBigEndian = isBigEndianExif(FileName)
 
         getExifProperty.Size = bmp.Size
 
@@ -595,7 +596,7 @@ Partial Public Class Form1
             getExifProperty.Orientation = 1
         Else
             Dim propItem As Imaging.PropertyItem = bmp.PropertyItems(idx)
-            getExifProperty.Orientation = BitConverter.ToInt16(propItem.Value, 0)
+            getExifProperty.Orientation = If(exifBigEndian, CShort(propItem.Value(0) * 256 + propItem.Value(1)), BitConverter.ToInt16(propItem.Value, 0))
         End If
 
         '北緯南緯
@@ -712,10 +713,34 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
+    ''' True while getExifProperty reads values that come in big-endian order: Mono's libgdiplus
+    ''' hands PropertyItem values over in the file's byte order, GDI+ always in little-endian.
+    ''' </summary>
+    Private exifBigEndian As Boolean
+
+    ''' <summary>
+    ''' Under Mono, whether the file's Exif block is big-endian: its TIFF header after "Exif"
+    ''' and two zero bytes starts with "MM" (big-endian) or "II" (little-endian).
+    ''' </summary>
+    Private Function isBigEndianExif(FileName As String) As Boolean
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return False
+        Dim head(65535) As Byte
+        Using fs As New FileStream(FileName, FileMode.Open, FileAccess.Read)
+            fs.Read(head, 0, head.Length)
+        End Using
+        Dim i As Integer = System.Text.Encoding.ASCII.GetString(head).IndexOf("Exif" & vbNullChar & vbNullChar)
+        Return i >= 0 AndAlso head(i + 6) = AscW("M"c)
+    End Function
+
+    ''' <summary>
     ''' Reads a 32-bit numerator at ofs and denominator at ofs+4 and returns their ratio, not an
     ''' integer. Example: 3050 over 100 gives 30.5.
     ''' </summary>
     Private Function BytetoInt(ByVal val() As Byte, ofs As Integer) As Single
+        If exifBigEndian Then
+            val = New Byte() {val(ofs + 3), val(ofs + 2), val(ofs + 1), val(ofs), val(ofs + 7), val(ofs + 6), val(ofs + 5), val(ofs + 4)}
+            ofs = 0
+        End If
         Dim uCnt1 As Single = BitConverter.ToInt32(val, ofs)
         Dim uCnt2 As Single = BitConverter.ToInt32(val, ofs + 4)
         BytetoInt = uCnt1 / uCnt2

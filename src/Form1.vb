@@ -141,7 +141,7 @@ Partial Public Class Form1
 
     ' 写真データボタン関連
     Private NearP() As Integer
-    Private selectingFileNumber As Integer
+    Private selectingFileNumber As Integer = -1
     Private SelectedFolder As String = "" 'パス名
 
     Private picLockF As Boolean = False ' 写真ロックフラグ

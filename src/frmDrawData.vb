@@ -116,17 +116,15 @@ Public Class frmDrawData
     Private Sub chkFileList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkFileList.ItemCheck
 
     End Sub
-    Private Sub chkFileList_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkFileList.ItemCheck
+    Private Sub chkFileList_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As ItemCheckEventArgs) Handles chkFileList.ItemCheck
         Dim Info As DrawData_Info
         Dim pos As Integer
-        Dim boolChecked As Boolean
-        pos = chkFileList.SelectedIndex
+        ' The row whose check changes, not the selected row: adding a checked row raises ItemCheck too.
+        pos = e.Index
         If pos = -1 Then Exit Sub
-        boolChecked = chkFileList.GetItemCheckState(pos)
         Info = DrawDataArrayList(pos)
-        ' ItemCheck fires before the check state changes, so the state read here is the old one,
-        ' and its negation is the new visibility.
-        Info.Visible = Not boolChecked
+        ' ItemCheck fires before the check state changes, so the new visibility comes from the event.
+        Info.Visible = (e.NewValue = CheckState.Checked)
         DrawDataArrayList(pos) = Info
     End Sub
 

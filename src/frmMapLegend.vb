@@ -22,7 +22,7 @@ Public Class frmMapLegend
         Dim MapLegendFileN As String = LegendFolder & "\" & "maplegend_list.txt"
 
         If clsGeneric.Check_and_Download_File(MapLegendFileN, "http://maps.example/legend/maplegend_list.txt", True) = False Then
-            Me.Close()
+            Return False
         End If
 
         Dim objReader As System.IO.StreamReader = New System.IO.StreamReader(MapLegendFileN, System.Text.Encoding.GetEncoding("utf-8"))

@@ -13,6 +13,8 @@ Namespace ELVEVIKUserControl
         Public Property Save_Flag As Boolean
 
         Public Sub New()
+            ' The children are laid out in this size; the Right anchors keep them inside when the form sizes the control.
+            Size = New Size(220, 46)
             lblCaption.SetBounds(0, 0, 200, 18)
             txtPath.SetBounds(0, 20, 180, 22)
             txtPath.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right

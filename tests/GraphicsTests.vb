@@ -282,4 +282,43 @@ Public Class GraphicsTests
                    End Try
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub AddingAFileInTheListKeepsTheSelectedFileDrawn()
+        UI.Run(Sub()
+                   Dim f = UI.StartForm()
+                   Dim dir As String = TempDir()
+                   Try
+                       Dim pic As PictureBox = Pane0(f)
+                       Dim cx As Integer = pic.Width \ 2, cy As Integer = pic.Height \ 2
+                       Dim kml As String = WriteFile(dir, "a.kml", "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document><Placemark><Point><coordinates>" &
+                                                     CoordAt(f, cx + 30, cy - 30) & "</coordinates></Point></Placemark></Document></kml>")
+                       Dim gpx As String = WriteFile(dir, "b.gpx", GpxText)
+                       With kjmap3.My.MySettings.Default
+                           .kmlPointShape = 1
+                           .kmlPointSize = 12
+                           .kmlPointInnerColor = Color.Red
+                       End With
+                       ' 一覧でa.kmlを追加して選び、b.gpxを追加してOK
+                       UI.DialogAnswers.Enqueue(Sub(w)
+                                                    Dim d As frmDrawData = CType(w, frmDrawData)
+                                                    d.BeginInvoke(Sub()
+                                                                      UI.AnswerFile(kml)
+                                                                      d.btnAddFile.PerformClick()
+                                                                      d.chkFileList.SelectedIndex = 0
+                                                                      UI.AnswerFile(gpx)
+                                                                      d.btnAddFile.PerformClick()
+                                                                      d.btnOK.PerformClick()
+                                                                  End Sub)
+                                                End Sub)
+                       f.mnuKMLView.PerformClick()
+                       Dim list As ArrayList = CType(UI.GetField(f, "DrawDataArrayList"), ArrayList)
+                       Assert.Equal({True, True}, list.Cast(Of DrawData_Info).Select(Function(i) i.Visible))
+                       Assert.Equal(Color.Red.ToArgb, PixelAt(f, cx + 30, cy - 30))
+                   Finally
+                       f.Close()
+                       Directory.Delete(dir, True)
+                   End Try
+               End Sub)
+    End Sub
 End Class

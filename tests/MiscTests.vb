@@ -49,6 +49,27 @@ Public Class MiscTests
     End Sub
 
     <Fact>
+    Public Sub FailedLegendListDownloadClosesOnlyTheLegendWindow()
+        UI.Run(Sub()
+                   Dim f = StartForm()
+                   Dim proxy = Net.WebRequest.DefaultWebProxy
+                   Try
+                       IO.File.Delete(CStr(GetField(f, "LegendFolder")) & "\maplegend_list.txt")
+                       Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+                       f.mnuMapLegend.PerformClick()
+                       Pump(300)
+                       ' Under Mono a form closed in its Load stays in OpenForms, disposed.
+                       Assert.True(Application.OpenForms.OfType(Of frmMapLegend).All(Function(lf) lf.IsDisposed))
+                       Assert.False(f.mnuMapLegend.Checked)
+                       Assert.True(f.Visible)
+                   Finally
+                       Net.WebRequest.DefaultWebProxy = proxy
+                       f.Close()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LegendFolderCheckRefusesNamesOutsideTheFolder()
         UI.Run(Sub()
                    Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "kjmap3_legendtest")

@@ -7,6 +7,15 @@ Imports System.Text
 ''' </summary>
 Public Class PhotoTests
 
+    ''' <summary>Byte order of the Exif block MakeJpeg writes: "MM" (big-endian) when True, else "II".</summary>
+    Private Shared BigEndian As Boolean
+
+    ''' <summary>A number's little-endian bytes, reversed for a big-endian block.</summary>
+    Private Shared Function Num(b As Byte()) As Byte()
+        If BigEndian Then Array.Reverse(b)
+        Return b
+    End Function
+
     ''' <summary>One TIFF directory at offset start: entries {tag, type, count, bytes}, long values after it.</summary>
     Private Shared Function Ifd(start As Integer, entries As Object()()) As Byte()
         Dim ms As New MemoryStream, w As New BinaryWriter(ms), extra As New MemoryStream
@@ -14,11 +23,11 @@ Public Class PhotoTests
         w.Write(CShort(entries.Length))
         For Each e In entries
             Dim d As Byte() = e(3)
-            w.Write(CUShort(e(0))) : w.Write(CShort(e(1))) : w.Write(CInt(e(2)))
+            w.Write(Num(BitConverter.GetBytes(CUShort(e(0))))) : w.Write(Num(BitConverter.GetBytes(CShort(e(1))))) : w.Write(Num(BitConverter.GetBytes(CInt(e(2)))))
             If d.Length <= 4 Then
                 w.Write(d) : w.Write(New Byte(3 - d.Length) {})
             Else
-                w.Write(dataPos) : extra.Write(d, 0, d.Length) : dataPos += d.Length
+                w.Write(Num(BitConverter.GetBytes(dataPos))) : extra.Write(d, 0, d.Length) : dataPos += d.Length
             End If
         Next
         w.Write(0)
@@ -33,14 +42,15 @@ Public Class PhotoTests
 
     Private Shared Function Rat(ParamArray v() As Integer) As Byte()
         Dim ms As New MemoryStream, w As New BinaryWriter(ms)
-        For Each x In v : w.Write(x) : w.Write(1) : Next
+        For Each x In v : w.Write(Num(BitConverter.GetBytes(x))) : w.Write(Num(BitConverter.GetBytes(1))) : Next
         Return ms.ToArray()
     End Function
 
     ''' <summary>
     ''' A 64x48 JPEG of one colour. lat/lon in whole seconds (Nothing = no GPS), dir -1 = none.
     ''' </summary>
-    Private Shared Sub MakeJpeg(path As String, col As Color, latSec As Integer?, lonSec As Integer?, dir As Integer, orientation As Short)
+    Private Shared Sub MakeJpeg(path As String, col As Color, latSec As Integer?, lonSec As Integer?, dir As Integer, orientation As Short, Optional bigEndianExif As Boolean = False)
+        BigEndian = bigEndianExif
         Dim jpg As Byte()
         Using bm As New Bitmap(64, 48), g = Graphics.FromImage(bm), ms As New MemoryStream
             g.Clear(col)
@@ -67,14 +77,14 @@ Public Class PhotoTests
         Dim ex = Ifd(exifStart, {New Object() {36867, 2, tm(0), tm(1)}})
         Dim ifd0Start = exifStart + ex.Length
         Dim mk = Asc0("Maker")
-        Dim ifd0 = Ifd(ifd0Start, {New Object() {271, 2, mk(0), mk(1)}, New Object() {274, 3, 1, BitConverter.GetBytes(orientation)},
-                                   New Object() {34665, 4, 1, BitConverter.GetBytes(exifStart)}, New Object() {34853, 4, 1, BitConverter.GetBytes(8)}})
+        Dim ifd0 = Ifd(ifd0Start, {New Object() {271, 2, mk(0), mk(1)}, New Object() {274, 3, 1, Num(BitConverter.GetBytes(orientation))},
+                                   New Object() {34665, 4, 1, Num(BitConverter.GetBytes(exifStart))}, New Object() {34853, 4, 1, Num(BitConverter.GetBytes(8))}})
         Using fs As New FileStream(path, FileMode.Create), w As New BinaryWriter(fs)
             Dim segLen = 2 + 6 + 8 + gps.Length + ex.Length + ifd0.Length
             w.Write(jpg, 0, 2)
             w.Write(New Byte() {&HFF, &HE1, CByte(segLen >> 8), CByte(segLen And 255)})
             w.Write(Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar))
-            w.Write(New Byte() {73, 73, 42, 0}) : w.Write(ifd0Start) : w.Write(gps) : w.Write(ex) : w.Write(ifd0)
+            w.Write(If(BigEndian, New Byte() {77, 77, 0, 42}, New Byte() {73, 73, 42, 0})) : w.Write(Num(BitConverter.GetBytes(ifd0Start))) : w.Write(gps) : w.Write(ex) : w.Write(ifd0)
             w.Write(jpg, 2, jpg.Length - 2)
         End Using
     End Sub
@@ -221,6 +231,73 @@ Public Class PhotoTests
                        f.Close()
                        ' Loading hosts ProgressBar in a status strip item that is removed undisposed; Mono's
                        ' finalizer of that item disposes the bar off the UI thread and fails at unload.
+                       f.ProgressBar.Dispose()
+                       Directory.Delete(dir, True)
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BigAndLittleEndianExifLandAtTheSamePoint()
+        UI.Run(Sub()
+                   Dim dir = NewFolder()
+                   Dim a = 35 * 3600 + 40 * 60 + 52, o = 139 * 3600 + 46 * 60 + 2
+                   MakeJpeg(Path.Combine(dir, "ii.jpg"), Color.Blue, a, o, 90, 6)
+                   MakeJpeg(Path.Combine(dir, "mm.jpg"), Color.Blue, a, o, 90, 6, True)
+                   Dim f = StartForm()
+                   Try
+                       OpenPhotoFolder(f, dir)
+                       Assert.Equal(2, CInt(GetField(f, "pictureFileNum")))
+                       For Each p In CType(GetField(f, "pictureFileList"), kjmap3.PictureFileListInfo()).Take(2)
+                           Assert.Equal(a / 3600.0, p.Exif.LatLon.Latitude, 4)
+                           Assert.Equal(o / 3600.0, p.Exif.LatLon.Longitude, 4)
+                           Assert.Equal(90.0F, p.Exif.Direction)
+                           Assert.Equal(12.0F, p.Exif.Altitude)
+                           Assert.Equal(6S, p.Exif.Orientation)
+                       Next
+                   Finally
+                       f.Close()
+                       f.ProgressBar.Dispose()
+                       Directory.Delete(dir, True)
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClickedMarkerKeepsThumbnailsUntilTheNextClick()
+        UI.Run(Sub()
+                   Dim dir = NewFolder()
+                   MakeJpeg(Path.Combine(dir, "a.jpg"), Color.Blue, 35 * 3600 + 40 * 60 + 48, 139 * 3600 + 46 * 60 + 12, -1, 1)
+                   Dim f = StartForm()
+                   Try
+                       Dim pane = CType(GetField(f, "picMap"), PictureBox())(0)
+                       Dim mouse = Sub(handler As String, p As Point)
+                                       CallPrivate(f, "picMap_" & handler, pane, New MouseEventArgs(If(handler = "MouseMove", MouseButtons.None, MouseButtons.Left), 1, p.X, p.Y, 0))
+                                   End Sub
+                       OpenPhotoFolder(f, dir)
+                       Dim sp = CType(GetField(f, "pictureFileList"), kjmap3.PictureFileListInfo())(0).ScreenPosition
+                       mouse("MouseMove", sp)
+                       mouse("MouseDown", sp)
+                       mouse("MouseUp", sp)
+                       ' Step by step from the marker across the gap to the edge of its thumbnail: it stays.
+                       Dim box = CType(GetField(f, "picThumbnailBox"), PictureBox())(0)
+                       Dim target As New Point(box.Left + box.Width \ 2, box.Top + box.Height \ 2)
+                       For i = 1 To 20
+                           Dim p As New Point(sp.X + (target.X - sp.X) * i \ 20, sp.Y + (target.Y - sp.Y) * i \ 20)
+                           If box.Bounds.Contains(p) Then Exit For
+                           mouse("MouseMove", p)
+                       Next
+                       Assert.Same(box, CType(GetField(f, "picThumbnailBox"), PictureBox())(0))
+                       CallPrivate(f, "picThumbnail_click", box, EventArgs.Empty)
+                       Pump(200)
+                       Application.OpenForms.OfType(Of kjmap3.frmPicture)().Single(Function(w) w.Text.StartsWith("a.jpg")).Close()
+                       ' The next click on the map ends the lock and removes the thumbnails.
+                       mouse("MouseDown", New Point(1, 1))
+                       mouse("MouseUp", New Point(1, 1))
+                       Assert.False(CBool(GetField(f, "picLockF")))
+                       Assert.Null(GetField(f, "picThumbnailBox"))
+                   Finally
+                       f.Close()
                        f.ProgressBar.Dispose()
                        Directory.Delete(dir, True)
                    End Try
