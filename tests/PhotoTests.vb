@@ -104,6 +104,15 @@ Public Class PhotoTests
         Pump(300)
     End Sub
 
+    ''' <summary>Closes the form and deletes the photo folder.</summary>
+    Private Shared Sub CloseAndDelete(f As kjmap3.Form1, dir As String)
+        f.Close()
+        ' Loading hosts ProgressBar in a status strip item that is removed undisposed; Mono's
+        ' finalizer of that item disposes the bar off the UI thread and fails at unload.
+        f.ProgressBar.Dispose()
+        Directory.Delete(dir, True)
+    End Sub
+
     Private Shared Function PaneImage(f As kjmap3.Form1) As Bitmap
         Return CType(CType(GetField(f, "picMap"), PictureBox())(0).Image, Bitmap)
     End Function
@@ -203,11 +212,7 @@ Public Class PhotoTests
                        Assert.NotEqual(Color.LightPink.ToArgb(), img.GetPixel(sp.X, sp.Y).ToArgb())
                        Assert.NotEqual(Color.Red.ToArgb(), img.GetPixel(sp.X + 16, sp.Y).ToArgb())
                    Finally
-                       f.Close()
-                       ' Loading hosts ProgressBar in a status strip item that is removed undisposed; Mono's
-                       ' finalizer of that item disposes the bar off the UI thread and fails at unload.
-                       f.ProgressBar.Dispose()
-                       Directory.Delete(dir, True)
+                       CloseAndDelete(f, dir)
                    End Try
                End Sub)
     End Sub
@@ -228,11 +233,7 @@ Public Class PhotoTests
                        f.mnuPicDataClear.PerformClick()
                        Assert.Contains(DialogTexts, Function(t) t.Contains("写真画像がありません。"))
                    Finally
-                       f.Close()
-                       ' Loading hosts ProgressBar in a status strip item that is removed undisposed; Mono's
-                       ' finalizer of that item disposes the bar off the UI thread and fails at unload.
-                       f.ProgressBar.Dispose()
-                       Directory.Delete(dir, True)
+                       CloseAndDelete(f, dir)
                    End Try
                End Sub)
     End Sub
@@ -256,9 +257,7 @@ Public Class PhotoTests
                            Assert.Equal(6S, p.Exif.Orientation)
                        Next
                    Finally
-                       f.Close()
-                       f.ProgressBar.Dispose()
-                       Directory.Delete(dir, True)
+                       CloseAndDelete(f, dir)
                    End Try
                End Sub)
     End Sub
@@ -297,9 +296,7 @@ Public Class PhotoTests
                        Assert.False(CBool(GetField(f, "picLockF")))
                        Assert.Null(GetField(f, "picThumbnailBox"))
                    Finally
-                       f.Close()
-                       f.ProgressBar.Dispose()
-                       Directory.Delete(dir, True)
+                       CloseAndDelete(f, dir)
                    End Try
                End Sub)
     End Sub
