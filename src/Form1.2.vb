@@ -49,8 +49,10 @@ Partial Public Class Form1
 
                     picMap(n).Refresh()
                     Dim gr As Graphics = picMap(n).CreateGraphics()
-                    gr.DrawLine(New Pen(Color.Black, 2), sp.X - 10, sp.Y, sp.X + 10, sp.Y)
-                    gr.DrawLine(New Pen(Color.Black, 2), sp.X, sp.Y - 10, sp.X, sp.Y + 10)
+                    Dim pen As New Pen(Color.Black, 2)
+                    gr.DrawLine(pen, sp.X - 10, sp.Y, sp.X + 10, sp.Y)
+                    gr.DrawLine(pen, sp.X, sp.Y - 10, sp.X, sp.Y + 10)
+                    pen.Dispose()
                     gr.Dispose()
                 End If
             End If
@@ -475,7 +477,6 @@ Partial Public Class Form1
                 chkKjmapVisible(n1 + 4).Checked = .BackTile.Visble
                 tracBarKjmap(n1 + 4).Value = .BackTile.AlphaValue
                 setCboSubDataset(n1 + 4)
-                cboMapDataSetAge(n1 + 4).SelectedIndex = Array.IndexOf(mapSetKjmap, .BackTile.TileMapID)
                 Dim mapIDListBack() As String = getComboboxAgeID(n1 + 4)
                 cboMapDataSetAge(n1 + 4).SelectedIndex = Array.IndexOf(mapIDListBack, .BackTile.TileMapIDSub)
             End With
@@ -494,9 +495,7 @@ Partial Public Class Form1
     End Function
     Private Function getComboboxAgeID(n As Integer) As String()
         Dim mapSet(cboMapDataSetAge(n).Items.Count - 1) As String
-        ' The loop stops one item short, so the array's last slot keeps Nothing and the last
-        ' item's Id is never matched by Array.IndexOf.
-        For i As Integer = 0 To cboMapDataSetAge(n).Items.Count - 2
+        For i As Integer = 0 To cboMapDataSetAge(n).Items.Count - 1
             Dim it2 As clsMyComboBoxItem = cboMapDataSetAge(n).Items(i)
             mapSet(i) = it2.Id
         Next
@@ -548,6 +547,8 @@ Partial Public Class Form1
             g.FillRectangle(Backbr2, Rect2)
             Dim pointT As System.Drawing.Point = New System.Drawing.Point(10, CInt(ScrData.MapScreen_Scale.Height - TextHeight - 10))
             g.DrawString(bkYearst.Copyright, outInfoFont, Brushes.Black, CType(pointT, PointF))
+            Backbr2.Dispose()
+            outInfoFont.Dispose()
         End If
     End Sub
     Public Sub Year_Print(ByRef g As Graphics, YearText As String, ByRef ScrData As Screen_info)
@@ -563,6 +564,8 @@ Partial Public Class Form1
             g.FillRectangle(Backbr2, Rect2)
             Dim pointT As Point = New Point(10, 10)
             g.DrawString(YearText, YearFont, Brushes.Black, pointT)
+            Backbr2.Dispose()
+            YearFont.Dispose()
         End If
     End Sub
 

@@ -328,9 +328,9 @@ ChangingScreen:
                     Case rbFourScreen.Checked
                         intNewIndex = intSrcNo + 1
                         If intNewIndex = 4 Then intNewIndex = 0
-                        TabControl.SelectedIndex = intNewIndex
                 End Select
             End If
+            TabControl.SelectedIndex = intNewIndex
             flgKeyPress = True
 
             ScrCenter = New Point(CInt(picMap(intNewIndex).Width / 2), CInt(picMap(intNewIndex).Height / 2))
@@ -814,9 +814,9 @@ ChangingScreen:
                 ' The rectangles start at -1 and are 2 pixels wider than each screen, so the
                 ' border lines fall just outside each map image.
                 g.DrawRectangle(p, -1, -1, picMap(0).Width + 1, picMap(0).Height + 1)
-                g.DrawRectangle(p, offset.X, -1, picMap(1).Width + 1, picMap(1).Height + 1)
-                g.DrawRectangle(p, -1, offset.Y, picMap(2).Width + 1, picMap(2).Height + 1)
-                g.DrawRectangle(p, offset.X, offset.Y, picMap(3).Width + 1, picMap(3).Height + 1)
+                g.DrawRectangle(p, offset.X - 1, -1, picMap(1).Width + 1, picMap(1).Height + 1)
+                g.DrawRectangle(p, -1, offset.Y - 1, picMap(2).Width + 1, picMap(2).Height + 1)
+                g.DrawRectangle(p, offset.X - 1, offset.Y - 1, picMap(3).Width + 1, picMap(3).Height + 1)
 
                 copypicMapInformationaBoxImage(g, 4, offset)
 
@@ -827,7 +827,7 @@ ChangingScreen:
 
         Dim msg As String = "今昔マップ3／今昔マップ on the web 　(C)山田 太郎"
         If UnderLogoF Then
-            g.FillRectangle(New SolidBrush(Color.Gray), 0, orgSrcnSize.Height, orgSrcnSize.Width, logoheight)
+            g.FillRectangle(Brushes.Gray, 0, orgSrcnSize.Height, orgSrcnSize.Width, logoheight)
             g.DrawString(msg, f_msg, Brushes.Black, 5, orgSrcnSize.Height + 1)
         Else
             Dim MsgLength As Single
@@ -845,7 +845,9 @@ ChangingScreen:
 
             g.FillRectangle(backBrush, rectMsg)
             g.DrawString(msg, f_msg, Brushes.Black, 10, Me.picMap(0).Height - logoheight - 10)
+            backBrush.Dispose()
         End If
+        f_msg.Dispose()
 
         'クロスカーソルを描画
         copyCrossCursor(g, offset)

@@ -35,8 +35,10 @@ Partial Public Class Form1
                 ' カーソルを描く
                 p.X = p.X + dx
                 p.Y = p.Y + dy
-                g.DrawLine(New Pen(Color.Black, 2), p.X - 10, p.Y, p.X + 10, p.Y)
-                g.DrawLine(New Pen(Color.Black, 2), p.X, p.Y - 10, p.X, p.Y + 10)
+                Dim pen As New Pen(Color.Black, 2)
+                g.DrawLine(pen, p.X - 10, p.Y, p.X + 10, p.Y)
+                g.DrawLine(pen, p.X, p.Y - 10, p.X, p.Y + 10)
+                pen.Dispose()
             End If
 
         Next i
@@ -93,7 +95,7 @@ Partial Public Class Form1
         For j As Integer = 0 To 1
             Try 'To enable try block
                 Dim URL As String = "http://geocode.csis.u-tokyo.ac.jp/cgi-bin/simple_geocode.cgi?" _
-                    + "charset=UTF8&addr=" + KeyWord
+                    + "charset=UTF8&addr=" + Uri.EscapeDataString(KeyWord)
                 If j = 0 Then URL = URL & "&series=STATION" Else URL = URL & "&series=ADDRESS"
 
                 Dim reader As XmlReader = XmlReader.Create(URL, settings)
@@ -387,7 +389,9 @@ Partial Public Class Form1
                     Case ".GIF" : Imagef = System.Drawing.Imaging.ImageFormat.Gif
                     Case ".PNG" : Imagef = System.Drawing.Imaging.ImageFormat.Png
                 End Select
-                getScrenBitMap(True).Save(dlg.FileName, Imagef)
+                Using bmp As Bitmap = getScrenBitMap(True)
+                    bmp.Save(dlg.FileName, Imagef)
+                End Using
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
@@ -467,6 +471,7 @@ Partial Public Class Form1
         Dim dlg As New frmDrawData
 
         dlg.ShowDialog(Me, DrawDataArrayList)
+        dlg.Dispose()
         printAllMaps()
 
     End Sub
@@ -505,10 +510,10 @@ Partial Public Class Form1
                     Dim LocFile As String = DataFolder & "\tilemapdata.xml"
                     ' Either download failing stops before the version is written, so the next
                     ' check offers the update again.
-                    If Not clsGeneric.Check_and_Download_File(LocFile, kjmapdataUrl & "tilemapdata.xml", True) Then Exit Sub
+                    If Not clsGeneric.Check_and_Download_File(LocFile, kjmapdataUrl & "tilemapdata.xml", True) Then Exit Try
 
                     LocFile = DataFolder & "\kjmapdata.js"
-                    If Not clsGeneric.Check_and_Download_File(LocFile, kjmapdataUrl & "kjmapdata.js", True) Then Exit Sub
+                    If Not clsGeneric.Check_and_Download_File(LocFile, kjmapdataUrl & "kjmapdata.js", True) Then Exit Try
 
                     LocalVn = netVn
                     ' The new version is written before restarting so the restarted program sees
@@ -563,10 +568,9 @@ Partial Public Class Form1
         Else
             Dim propItem As Imaging.PropertyItem = bmp.PropertyItems(idx)
             Dim s As String = ASCtoStr(propItem.Value)
-            ' The date text must match this exact pattern; any other text throws to the caller.
-            Dim dtm As DateTime = DateTime.ParseExact(s, "yyyy:MM:dd HH:mm:ss", Nothing)
-
-            getExifProperty.time = dtm
+            ' A date text that does not match this exact pattern leaves the time empty.
+            Dim dtm As DateTime
+            If DateTime.TryParseExact(s, "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, dtm) Then getExifProperty.time = dtm
 
         End If
 

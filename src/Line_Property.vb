@@ -44,9 +44,11 @@ Public Structure Line_Property
     Public Sub Set_Same_Width_to_LinePat(Width As Single)
         '基本線
         Me.BasicLine.SolidLine.Width = Width
+        '並行線
+        Me.ParallelLine.P_CenterLine.SolidLine.Width = Width
         'それ以外
         With Me
-            ' Only BasicLine's solid line and parts 0 to 5 of each line type get the width.
+            ' Parts 0 to 5 of the basic, cross and parallel lines each get the width.
             For iParts As Integer = 0 To 5
                 Dim basicParts As kjmap3.OptionalLine_Data_info = .BasicLine.Get_CenterLineParts(iParts)
                 Dim crossparts As kjmap3.Optional_X_Line_Data_info = .CrossLine.Get_CrossLineParts(iParts)

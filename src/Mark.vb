@@ -1,7 +1,7 @@
 Public Enum enmMarkPrintType
     Mark = 0
     Word = 1
-    Picture = 1
+    Picture = 2
 End Enum
 
 Public Structure Mark_Info

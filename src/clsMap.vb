@@ -44,7 +44,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
                 .Refresh()
                 'リソースを解放する
                 g.Dispose()
-                canvas.Dispose()
             Catch ex As Exception
             End Try
         End With
@@ -86,7 +85,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
         picMap.Refresh()
         'リソースを解放する
         g.Dispose()
-        canvas.Dispose()
     End Sub
 
     Dim canvasSub As Bitmap
@@ -94,7 +92,7 @@ Public Class clsPictureBoxDragOrWheelImageChange
     Public Function GetBackCanvasGrapics(ByRef picMap As PictureBox) As Graphics
         canvasSub = New Bitmap(picMap.Width, picMap.Height)
         ' The caller draws on this Graphics and then passes it to setGraphics. That method shows
-        ' canvasSub and disposes both the Graphics and the bitmap.
+        ' canvasSub and disposes the Graphics; the bitmap is disposed when the next image replaces it.
         GetBackCanvasGrapics = Graphics.FromImage(canvasSub)
         GetBackCanvasGrapics.DrawImage(backCanvas, 0, 0)
     End Function
@@ -109,7 +107,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
         picMap.Refresh()
         'リソースを解放する
         g.Dispose()
-        canvasSub.Dispose()
 
     End Sub
 

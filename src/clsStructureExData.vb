@@ -374,6 +374,7 @@ Public Structure strYMD
             If duration1.StartTime.nullFlag Then Return False
             If duration1.StartTime.getDateTime <= duration2.StartTime.getDateTime Then Return False
             If duration2.EndTime.nullFlag Then Return True
+            If duration1.EndTime.nullFlag Then Return False
             If duration1.EndTime.getDateTime <= duration2.EndTime.getDateTime Then Return True
             Return False
         Else
@@ -459,8 +460,8 @@ Public Structure Start_End_Time_data
     Public Overloads Sub fromString(Value As String, Separater As String)
         ' Everything up to and including the first Separater is dropped. If it is not found, the
         ' whole string is parsed.
-        Dim p As Integer = Value.IndexOf(Separater) + 1
-        fromString(Value.Substring(p))
+        Dim p As Integer = Value.IndexOf(Separater)
+        fromString(Value.Substring(If(p = -1, 0, p + Separater.Length)))
     End Sub
 
     ''' <summary>

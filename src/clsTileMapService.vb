@@ -205,7 +205,7 @@ Public Class clsTileMapService
         TMP.Copyright = "国土地理院" & vbCrLf & "空中写真（1945～1950年）"
         TMP.Tag = "国土地理院空中写真"
         TMP.ID = "gsiortho"
-        TMP.IDSub = " " & vbTab & "ort_USA10"
+        TMP.IDSub = "ort_USA10"
         TMP.ReverseF = False
         TMP.URL = "http://cyberjapandata.gsi.go.jp/xyz/ort_USA10/"
         TMP.ZoomLevelMin = 15
@@ -1139,9 +1139,10 @@ Public Class clsTileMapService
         ' Single values are rounded to Integer on assignment.
         Dim SizeX As Integer = ImageEnd.X - ImageStart.X + 1
         Dim SizeY As Integer = ImageEnd.Y - ImageStart.Y + 1
+        Dim img As Image = Nothing
         Try
             '画像を取り込む
-            Dim img As Image = Image.FromFile(FilePath)
+            img = Image.FromFile(FilePath)
             '輝度、コントラストから変換式を求める
             Dim dblBright As Single = Brightness / 100
             ' The contrast factor is ((100 + Contrast) / 100) squared. Contrast 0 gives 1
@@ -1172,12 +1173,14 @@ Public Class clsTileMapService
             End If
 
             g.DrawImage(img, New Rectangle(CInt(ImageStart.X), CInt(ImageStart.Y), SizeX, SizeY), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, ia)
+            ia.Dispose()
             ' Image.FromFile keeps the file open until Dispose, so the cached file cannot be
             ' replaced or deleted before this call.
             img.Dispose()
             Return True
         Catch ex As Exception
             ' A missing, partial or unreadable tile file returns False and nothing is drawn.
+            If img IsNot Nothing Then img.Dispose()
             Return False
         End Try
     End Function

@@ -149,6 +149,9 @@ Public Class frmKMZfileOut
             IO.Directory.Delete(TPath, True)
         Catch ex As Exception
             MsgBox(ex.Message, vbExclamation)
+            If IO.Directory.Exists(TPath) Then IO.Directory.Delete(TPath, True)
+            frm.printMap(picBox, ScrData, False, "")
+            CloseCancelF = True
             Exit Sub
         End Try
         '地図を戻す

@@ -21,6 +21,16 @@ Public Class frmSettings
     'フォームが閉じられれるときに設定項目を保存する
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
 
+        ' The size boxes accept typed text: one that is not a number keeps the dialog open and
+        ' nothing is saved.
+        For Each cbo As ComboBox In {cboScaleFontSize, cboYearFontSize, cboMapInformationFontSize, cboOuterMapFontSize, cboMarkFontSize, cbPointSize}
+            If Not IsNumeric(cbo.Text) Then
+                MsgBox("サイズには数値を入力して下さい。", vbExclamation)
+                CloseCancelF = True
+                Exit Sub
+            End If
+        Next
+
         With My.Settings
             .CacheFLag = cbFolderChache.Checked
 
@@ -28,8 +38,6 @@ Public Class frmSettings
 
             .Font = cboFont.Text
 
-            ' These combo boxes accept typed text, so each must hold a number for CSng and CInt to
-            ' succeed.
             .ScaleFontSize = CSng(cboScaleFontSize.Text)
             .YearFontSize = CSng(cboYearFontSize.Text)
             .MapInformationFontSize = CSng(cboMapInformationFontSize.Text)

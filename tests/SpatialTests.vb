@@ -76,4 +76,15 @@ Public Class SpatialTests
         Assert.Equal("大正6-昭和2年", clsGeneric.get_DataYear(1917, 1927))
         Global.kjmap3.My.Settings.EraPrintType = era
     End Sub
+
+    <Fact>
+    Public Sub DurationsWithAnOpenEndAndSeparatedDatesRead()
+        Dim bounded As New Start_End_Time_data(New strYMD(1900, 1, 1), New strYMD(1950, 1, 1))
+        Dim openEnd As New Start_End_Time_data(New strYMD(1910, 1, 1), New strYMD())
+        Assert.False(strYMD.checkDurationInclusion(openEnd, bounded))
+        Dim d As New Start_End_Time_data
+        d.fromString("期間::1900/01/02-1910/12/31", "::")
+        Assert.Equal(New strYMD(1900, 1, 2).toValue, d.StartTime.toValue)
+        Assert.Equal(New strYMD(1910, 12, 31).toValue, d.EndTime.toValue)
+    End Sub
 End Class

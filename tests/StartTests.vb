@@ -106,6 +106,15 @@ Public Class StartTests
                    CallPrivate(f, "picMap_MouseWheel", Pics(f)(0), New MouseEventArgs(MouseButtons.None, 0, 50, 50, 120))
                    Assert.Equal(w / 1.2F, Scr(f, 0).ScrView.Width, 4)
                    Assert.Equal(Scr(f, 0).ScrView, Scr(f, 1).ScrView)
+                   ' Zoom, drag snapshot and back-canvas drawing each leave a usable image in the pane.
+                   Dim op = DirectCast(GetField(f, "picMapImageOperation"), clsPictureBoxDragOrWheelImageChange)
+                   op.pictureBoxMouseWheel(Pics(f)(0), New Point(50, 50), 120, Scr(f, 0))
+                   CType(Pics(f)(0).Image, Bitmap).GetPixel(1, 1)
+                   op.getPictureImage(Pics(f)(0))
+                   op.setBackCanvasSamePosition(Pics(f)(0))
+                   CType(Pics(f)(0).Image, Bitmap).GetPixel(1, 1)
+                   op.setGraphics(op.GetBackCanvasGrapics(Pics(f)(0)))
+                   CType(Pics(f)(0).Image, Bitmap).GetPixel(1, 1)
 
                    ' A left drag of 100 px moves the view 100 px the other way, then glides on.
                    Dim before As PointF = Scr(f, 0).Get_CenterPoint
@@ -154,6 +163,12 @@ Public Class StartTests
                    Assert.Equal("gsiortho", Scr(f, 0).BackTile.TileMapID)
                    Assert.Equal("ortho", Scr(f, 0).BackTile.TileMapIDSub)
                    Assert.True(Scr(f, 0).BackTile.Visble)
+                   ' Filling the controls again keeps a background listed after more sets than it has
+                   ' sub-sets, and the last age ("standard").
+                   AgeCombo(f, 0).SelectedIndex = 4
+                   f.setScrDataSettoControl()
+                   Assert.Equal(0, AgeCombo(f, 4).SelectedIndex)
+                   Assert.Equal(4, AgeCombo(f, 0).SelectedIndex)
                    CType(GetField(f, "chkKjmapVisible"), CheckBox())(0).Checked = False
                    Assert.False(Scr(f, 0).KJTile.Visble)
                    f.Close()
