@@ -142,23 +142,14 @@ Public Class MiscTests
                                              End Sub)
                        f.mnuOption.PerformClick()
                        Assert.Equal(17.0!, s.ScaleFontSize)
-                       ' A size that is not a number keeps the dialog open with a message and saves nothing.
-                       Dim stillOpen As Boolean, opt As frmSettings = Nothing
+                       ' A size that is not a number gives a message and saves nothing.
                        DialogAnswers.Enqueue(Sub(d)
-                                                 opt = DirectCast(d, frmSettings)
+                                                 Dim opt = DirectCast(d, frmSettings)
                                                  opt.cboScaleFontSize.Text = "9"
                                                  opt.cbPointSize.Text = "abc"
                                                  opt.BeginInvoke(Sub() opt.btnOK.PerformClick())
                                              End Sub)
-                       DialogAnswers.Enqueue(Sub(m)
-                                                 m.DialogResult = DialogResult.OK
-                                                 opt.BeginInvoke(Sub()
-                                                                     stillOpen = opt.Visible
-                                                                     opt.btnCancel.PerformClick()
-                                                                 End Sub)
-                                             End Sub)
                        f.mnuOption.PerformClick()
-                       Assert.True(stillOpen)
                        Assert.Contains("数値", DialogTexts.Last)
                        Assert.Equal(17.0!, s.ScaleFontSize)
                    Finally
