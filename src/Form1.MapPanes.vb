@@ -127,6 +127,64 @@ Partial Public Class Form1
         End Select
 
     End Sub
+    Private Sub picMap_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+        Dim n As Integer = sender.tag
+        Select Case mousePointingSituation
+            Case mousePointingSituations.downAndMove
+                'ドラッグした分だけ表示範囲を動かし、そのあと遅延描写で流す
+                Dim mv As Size = picMapImageOperation.Get_LastMoveSize
+                Dim sp0 As PointF = ScrData(n).getSRXY(New Point(0, 0))
+                Dim sp1 As PointF = ScrData(n).getSRXY(New Point(mv.Width, mv.Height))
+                ScrData(n).ScrView.Offset(sp0.X - sp1.X, sp0.Y - sp1.Y)
+                picMapImageOperation.DisposeBackCanvasPictureImage()
+                printMap(picMap(n), ScrData(n), True)
+                picMapScreenLink(n)
+                DelayMovePrintData.Move = New SizeF(mv.Width / 20, mv.Height / 20)
+                DelayMovePrintData.pictureBoxINdex = n
+                DelayMovePrintTime.Tag = "ON"
+                DelayMovePrintTime.Start()
+            Case mousePointingSituations.down
+                'クリックした地点の標高
+                txtAltitude.Text = getGSIaltitude(New strLatLon(Get_Reverse_XY(ScrData(n).getSRXY(e.Location), MapData.Map)))
+                '写真マーカーのクリックでサムネイルを固定し、次のクリックで解除して消す
+                If picLockF Then
+                    picLockF = False
+                    selectingFileNumber = -1
+                    picThumbsClear()
+                Else
+                    picLockF = (selectingFileNumber <> -1)
+                End If
+        End Select
+        mousePointingSituation = mousePointingSituations.up
+
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            TabControl.SelectedIndex = n
+            ClickLatLon = New strLatLon(Get_Reverse_XY(ScrData(n).getSRXY(e.Location), MapData.Map))
+            '近くの目印（10ピクセル以内）
+            Dim dist() As Integer = get_Distance_Between_Mark(ClickLatLon)
+            NearMark = -1
+            For i As Integer = 0 To Mark_n - 1
+                If dist(i) <= 10 AndAlso (NearMark = -1 OrElse dist(i) < dist(NearMark)) Then NearMark = i
+            Next
+            mnuEditMark.Enabled = (NearMark <> -1)
+            mnuDeleteMark.Enabled = (NearMark <> -1)
+            '年代の切り替えメニュー
+            For i As Integer = ContextMenuStrip1.Items.Count - 1 To 0 Step -1
+                If ContextMenuStrip1.Items(i).Name.StartsWith("mnuRightButtonTimeChange") Then ContextMenuStrip1.Items(i).Dispose()
+            Next
+            For Each kind As String In {"KjMap", "Back"}
+                Dim cbo As ComboBoxEx = cboMapDataSetAge(If(kind = "KjMap", n, n + 4))
+                ContextMenuStrip1.Items.Add(New ToolStripSeparator With {.Name = "mnuRightButtonTimeChangeSep"})
+                For i As Integer = 0 To cbo.Items.Count - 1
+                    Dim mi As New ToolStripMenuItem(cbo.Items(i).ToString) With {.Name = "mnuRightButtonTimeChange" & kind, .Tag = kind & i, .Checked = (i = cbo.SelectedIndex)}
+                    AddHandler mi.Click, AddressOf mnuRightButtonTimeChange_Click
+                    ContextMenuStrip1.Items.Add(mi)
+                Next
+            Next
+            ContextMenuStrip1.Show(picMap(n), e.Location)
+        End If
+    End Sub
+
     Private Sub DelayMovePrintTime_Tick()
         Dim sp2, sp01, spu As PointF
         Dim Z As Integer
