@@ -58,7 +58,7 @@ Partial Public Class Form1
         ResizeScreen()
         initScrData()
         setScrDataSettoControl()
-        AddHandler mnuScreenLink.CheckedChanged, AddressOf chkFirstScreenLink_CheckedChanged
+        AddHandler mnuScreenLink.CheckedChanged, AddressOf mnuScreenLink_CheckedChanged
         Me.Tag = ""
         printAllMaps()
     End Sub

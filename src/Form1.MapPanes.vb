@@ -19,9 +19,7 @@ Partial Public Class Form1
     ''' Repainting every visible pane wipes the transient cursor crosses.
     ''' </summary>
     Private Sub picMap_MouseLeave(sender As Object, e As System.EventArgs)
-        Dim xpicbox As Boolean
         For n As Integer = 0 To 3
-            xpicbox = False
             If picMap(n).Visible Then
                 picMap(n).Refresh()
             End If
@@ -186,7 +184,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub DelayMovePrintTime_Tick()
-        Dim sp2, sp01, spu As PointF
+        Dim sp01, spu As PointF
         Dim Z As Integer
 
 
@@ -221,7 +219,7 @@ Partial Public Class Form1
     End Sub
 
     Private Function getGSIaltitude(latlon As strLatLon) As String
-        Dim s, StartStr, EndStr As String, NaichiP1, NaichiP2, VeryLength As Integer
+        Dim s, ElevationStr As String, ValueStart, ValueEnd, ValueLength As Integer
         Dim wc As New System.Net.WebClient()
 
         Dim HeightUri = "http://cyberjapandata2.gsi.go.jp/general/dem/scripts/getelevation.php?lat=" & latlon.Latitude.ToString & "&lon=" & latlon.Longitude.ToString & "&outtype=JSON"
@@ -229,13 +227,13 @@ Partial Public Class Form1
         Try
             s = wc.DownloadString(HeightUri)
             '            "{"elevation":40.2,"hsrc":"数値地図5m標高"}"
-            NaichiP1 = InStr(s, ":") + 1
-            NaichiP2 = InStr(s, ",") - 1
-            VeryLength = NaichiP2 - NaichiP1 + 1
+            ValueStart = InStr(s, ":") + 1
+            ValueEnd = InStr(s, ",") - 1
+            ValueLength = ValueEnd - ValueStart + 1
             '第一引数string
-            StartStr = Mid(s, NaichiP1, VeryLength)
-            '第二引数 NaichiP1から数えてVeryLengthまでの文字列
-            getGSIaltitude = StartStr & "m(国土地理院標高API)"
+            ElevationStr = Mid(s, ValueStart, ValueLength)
+            '第二引数 ValueStartから数えてValueLengthまでの文字列
+            getGSIaltitude = ElevationStr & "m(国土地理院標高API)"
         Catch ex As Exception
             getGSIaltitude = ""
         End Try
@@ -569,12 +567,12 @@ Partial Public Class Form1
         ' Panes 0-3 list the historic dataset's ages plus "standard". Panes 4-7 list the tile sets
         ' of the chosen background.
         If n <= 3 Then
-            Dim masstu1 As strkjmapDataSetList_info
-            masstu1 = kjmapDataSet.Item(cmbItem.Id)
-            For s1 As Integer = 0 To masstu1.AgeDataSet.Count - 1
-                Dim masstu2 As strkjmapDataSetAge_Info = masstu1.AgeDataSet.Item(s1)
-                Dim dataY As String = clsGeneric.get_DataYear(masstu2.StartYear, masstu2.EndYear.ToString)
-                cboMapDataSetAge(n).Items.Add(New clsMyComboBoxItem(masstu2.FolderName, dataY))
+            Dim dataSetInfo As strkjmapDataSetList_info
+            dataSetInfo = kjmapDataSet.Item(cmbItem.Id)
+            For s1 As Integer = 0 To dataSetInfo.AgeDataSet.Count - 1
+                Dim ageInfo As strkjmapDataSetAge_Info = dataSetInfo.AgeDataSet.Item(s1)
+                Dim dataY As String = clsGeneric.get_DataYear(ageInfo.StartYear, ageInfo.EndYear)
+                cboMapDataSetAge(n).Items.Add(New clsMyComboBoxItem(ageInfo.FolderName, dataY))
             Next
             cboMapDataSetAge(n).Items.Add(New clsMyComboBoxItem("standard", "地理院地図"))
         Else
@@ -604,7 +602,7 @@ Partial Public Class Form1
             Dim Backbr2 As SolidBrush = New SolidBrush(Color.FromArgb(200, 255, 255, 255))
             g.FillRectangle(Backbr2, Rect2)
             Dim pointT As System.Drawing.Point = New System.Drawing.Point(10, CInt(ScrData.MapScreen_Scale.Height - TextHeight - 10))
-            g.DrawString(bkYearst.Copyright, outInfoFont, Brushes.Black, CType(pointT, PointF))
+            g.DrawString(bkYearst.Copyright, outInfoFont, Brushes.Black, pointT)
             Backbr2.Dispose()
             outInfoFont.Dispose()
         End If

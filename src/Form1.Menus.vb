@@ -3,8 +3,6 @@ Imports System.Xml
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private u As Point
-
     Private Sub mnuCopy_Click(sender As Object, e As EventArgs) Handles mnuCopy.Click
         'クリップボードへコピー
         Clipboard.SetImage(getScrenBitMap(True))
@@ -62,7 +60,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub mnuScaleVisible_Click(sender As Object, e As EventArgs) Handles _
+    Private Sub mnuViewItems_CheckedChanged(sender As Object, e As EventArgs) Handles _
     mnuScaleVisible.CheckedChanged, mnuCrossCursorVisible.CheckedChanged, mnuYearVisible.CheckedChanged, _
     mnuMapFrameVisible.CheckedChanged, mnuMapInformationVisible.CheckedChanged, mnuMarkVisible.CheckedChanged,
     mnuGraphic.CheckedChanged, mnuPictureVisible.CheckedChanged
@@ -88,12 +86,11 @@ Partial Public Class Form1
         settings.IgnoreWhitespace = True
         settings.IgnoreComments = True
 
-        Dim tcnt As Integer = 0
         Dim tagstr As String = ""
         ' Pass 0 asks the geocoder for stations and pass 1 for addresses; pass 1 only runs when
         ' pass 0 found no candidate.
         For j As Integer = 0 To 1
-            Try 'To enable try block
+            Try
                 Dim URL As String = "http://geocode.csis.u-tokyo.ac.jp/cgi-bin/simple_geocode.cgi?" _
                     + "charset=UTF8&addr=" + Uri.EscapeDataString(KeyWord)
                 If j = 0 Then URL = URL & "&series=STATION" Else URL = URL & "&series=ADDRESS"
@@ -175,9 +172,9 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub txtSearchBox_PreviewKeyDown(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtSearchBox.KeyPress
+    Private Sub txtSearchBox_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtSearchBox.KeyPress
         ' Enter runs the search; marking it handled keeps the character out of the text box.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = vbCr Then
             btnSearch.PerformClick()
             e.Handled = True
         End If
@@ -274,10 +271,8 @@ Partial Public Class Form1
 
     Private Sub mnuEditMark_Click(sender As Object, e As EventArgs) Handles mnuEditMark.Click
         Dim dlg As New frmMark
-        Dim m As Mark_Info
         ' NearMark is the mark closest to the last right-click; the edit replaces that entry in
         ' place.
-        m = MarkList(NearMark)
         If dlg.ShowDialog(MarkList(NearMark)) = Windows.Forms.DialogResult.OK Then
             MarkList(NearMark) = dlg.getResult()
             printAllMaps()
@@ -379,7 +374,7 @@ Partial Public Class Form1
         dlg.RestoreDirectory = True
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            Try ' To enable try block
+            Try
                 ' The extension is upper-cased so the format is chosen regardless of letter case.
                 Dim ExtName As String = UCase(System.IO.Path.GetExtension(dlg.FileName))
                 Dim Imagef As System.Drawing.Imaging.ImageFormat
@@ -398,7 +393,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub mnuMapLegend_Click(sender As Object, e As EventArgs) Handles mnuMapLegend.CheckedChanged
+    Private Sub mnuMapLegend_CheckedChanged(sender As Object, e As EventArgs) Handles mnuMapLegend.CheckedChanged
         If Me.Tag = "OFF" Then Exit Sub
         ' Unchecking closes every owned legend window; checking opens a new one owned by this
         ' form.
@@ -419,24 +414,24 @@ Partial Public Class Form1
     Private Sub mnuOption_Click(sender As Object, e As EventArgs) Handles mnuOption.Click
 
         ' Holds the era format before the dialog, to detect a change afterwards.
-        Dim bEraPrintTypeChanged As Integer = My.Settings.EraPrintType
+        Dim oldEraPrintType As Integer = My.Settings.EraPrintType
         Dim Dlg As Form
         Dlg = New frmSettings()
 
         If Dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
             'EraPrintTypeが変更された場合にコンボボックスの表示項目を設定し直す。
-            If bEraPrintTypeChanged <> My.Settings.EraPrintType Then
+            If oldEraPrintType <> My.Settings.EraPrintType Then
                 ' The year captions of all four age lists are rebuilt by index, so each list keeps
                 ' its item order and selection.
                 For idx As Integer = 0 To 3
-                    Dim MapData As clsMyComboBoxItem = CType(cboMapDataSet(idx).SelectedItem, clsMyComboBoxItem)
+                    Dim dataSetItem As clsMyComboBoxItem = CType(cboMapDataSet(idx).SelectedItem, clsMyComboBoxItem)
                     Dim kjmapDataSetInfo As strkjmapDataSetList_info
-                    kjmapDataSetInfo = CType(kjmapDataSet(MapData.Id), strkjmapDataSetList_info)
+                    kjmapDataSetInfo = CType(kjmapDataSet(dataSetItem.Id), strkjmapDataSetList_info)
                     For nn As Integer = 0 To kjmapDataSetInfo.AgeDataSet.Count - 1
                         Dim cboMapItemdataAge As strkjmapDataSetAge_Info
                         cboMapItemdataAge = CType(kjmapDataSetInfo.AgeDataSet(nn), strkjmapDataSetAge_Info)
-                        Dim year As String = clsGeneric.get_DataYear(cboMapItemdataAge.StartYear, CInt(cboMapItemdataAge.EndYear.ToString))
+                        Dim year As String = clsGeneric.get_DataYear(cboMapItemdataAge.StartYear, cboMapItemdataAge.EndYear)
 
                         cboMapDataSetAge(idx).Items(nn) = New clsMyComboBoxItem(cboMapItemdataAge.FolderName, year)
 
@@ -477,7 +472,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub TrackBarContrast_Scroll(sender As Object, e As EventArgs) Handles TrackBarContrast.ValueChanged
+    Private Sub TrackBarContrast_ValueChanged(sender As Object, e As EventArgs) Handles TrackBarContrast.ValueChanged
         'コントラストの変更　完了時に反映する
         printAllMaps()
 
@@ -547,7 +542,7 @@ Partial Public Class Form1
     Private Function getExifProperty(FileName As String, ByRef thumbBmp As Bitmap) As strExifProperty
         'jpgファイルからExifデータを取り出す
         Dim bmp As System.Drawing.Bitmap
-        Try    ' To enable try block
+        Try
             bmp = New Bitmap(FileName)
 
         Catch ex As Exception
@@ -618,9 +613,9 @@ Partial Public Class Form1
             Dim prop_ido As Imaging.PropertyItem = bmp.PropertyItems(Array.IndexOf(propItems, 2))
             ' Each of degrees, minutes and seconds is an 8-byte ratio, hence offsets 0, 8 and 16.
             ' Example: 35, 40 and 30 give 35 + 40/60 + 30/3600 = 35.675.
-            Dim do0 As Single = BytetoInt(prop_ido.Value, 0)
-            Dim ho0 As Single = BytetoInt(prop_ido.Value, 8)
-            Dim byo0 As Single = BytetoInt(prop_ido.Value, 16)
+            Dim do0 As Single = BytetoRational(prop_ido.Value, 0)
+            Dim ho0 As Single = BytetoRational(prop_ido.Value, 8)
+            Dim byo0 As Single = BytetoRational(prop_ido.Value, 16)
             getExifProperty.LatLon.Latitude = do0 + ho0 / 60 + byo0 / 3600
 
             ' Southern latitudes become negative.
@@ -641,9 +636,9 @@ Partial Public Class Form1
             EastOrWest = ASCtoStr(propItem.Value)
             Dim prop_kedo As Imaging.PropertyItem = bmp.PropertyItems(Array.IndexOf(propItems, 4))
 
-            Dim do0 As Single = BytetoInt(prop_kedo.Value, 0)
-            Dim ho0 As Single = BytetoInt(prop_kedo.Value, 8)
-            Dim byo0 As Single = BytetoInt(prop_kedo.Value, 16)
+            Dim do0 As Single = BytetoRational(prop_kedo.Value, 0)
+            Dim ho0 As Single = BytetoRational(prop_kedo.Value, 8)
+            Dim byo0 As Single = BytetoRational(prop_kedo.Value, 16)
             getExifProperty.LatLon.Longitude = do0 + ho0 / 60 + byo0 / 3600
 
             ' Western longitudes become negative.
@@ -659,24 +654,22 @@ Partial Public Class Form1
             getExifProperty.Altitude = -9999
         Else
             Dim propItem As Imaging.PropertyItem = bmp.PropertyItems(idx)
-            getExifProperty.Altitude = BytetoInt(propItem.Value, 0)
+            getExifProperty.Altitude = BytetoRational(propItem.Value, 0)
         End If
 
         '進行方向
-        Dim psString As String = ""
         idx = Array.IndexOf(propItems, 16)
         If idx = -1 Then
             getExifProperty.Direction = -9999
         Else
             Dim propItem As Imaging.PropertyItem = bmp.PropertyItems(idx)
-            psString = ASCtoStr(propItem.Value)
             ' The direction value is read only when its reference entry is present too.
             idx = Array.IndexOf(propItems, 17)
             If idx = -1 Then
                 getExifProperty.Direction = -9999
             Else
                 propItem = bmp.PropertyItems(idx)
-                getExifProperty.Direction = CType(BytetoInt(propItem.Value, 0), Single)
+                getExifProperty.Direction = BytetoRational(propItem.Value, 0)
             End If
         End If
 
@@ -706,10 +699,10 @@ Partial Public Class Form1
     ''' <summary>
     ''' Zero bytes are dropped and every other byte becomes one character.
     ''' </summary>
-    Private Function ASCtoStr(ByVal aaa() As Byte) As String
+    Private Function ASCtoStr(ByVal bytes() As Byte) As String
         '値の文字化
         ASCtoStr = ""
-        For Each a As Byte In aaa
+        For Each a As Byte In bytes
             If a <> 0 Then
                 ASCtoStr = ASCtoStr & Chr(a)
             End If
@@ -737,17 +730,17 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Reads a 32-bit numerator at ofs and denominator at ofs+4 and returns their ratio, not an
-    ''' integer. Example: 3050 over 100 gives 30.5.
+    ''' Reads a 32-bit numerator at ofs and denominator at ofs+4 and returns their ratio.
+    ''' Example: 3050 over 100 gives 30.5.
     ''' </summary>
-    Private Function BytetoInt(ByVal val() As Byte, ofs As Integer) As Single
+    Private Function BytetoRational(ByVal val() As Byte, ofs As Integer) As Single
         If exifBigEndian Then
             val = New Byte() {val(ofs + 3), val(ofs + 2), val(ofs + 1), val(ofs), val(ofs + 7), val(ofs + 6), val(ofs + 5), val(ofs + 4)}
             ofs = 0
         End If
-        Dim uCnt1 As Single = BitConverter.ToInt32(val, ofs)
-        Dim uCnt2 As Single = BitConverter.ToInt32(val, ofs + 4)
-        BytetoInt = uCnt1 / uCnt2
+        Dim numerator As Single = BitConverter.ToInt32(val, ofs)
+        Dim denominator As Single = BitConverter.ToInt32(val, ofs + 4)
+        BytetoRational = numerator / denominator
     End Function
 
     Private Sub sortDragDropFiles(ByRef fileNameList() As String, jpgScrNum As Integer)

@@ -279,9 +279,6 @@ Partial Public Class Form1
                     bm.RotateFlip(RotateFlipType.Rotate270FlipNone)
             End Select
 
-            Dim picOrginTop As Integer 'タイトルラベルの下に表示剃るための補正値
-            picOrginTop = bm.Height + picLabel.Height
-
             With picBox
                 .Width = bm.Width
                 .Height = bm.Height

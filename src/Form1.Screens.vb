@@ -25,10 +25,6 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim UpdateF As Boolean = False
-
-        'ダウンロードすべきファイル名リスト(kjmapdataのみ)
-        Dim FNList As String()
         'フォルダー名込みのファイル
         Dim mapdata_jsFile As String = DataFolder & "\kjmapdata.js"
         Dim tilemapdataFile As String = DataFolder & "\tilemapdata.xml"
@@ -241,7 +237,6 @@ Partial Public Class Form1
             pixScrMove = pixScrMove * 2
         End If
 
-        Dim SrcLocation As Point
         Dim PointF2 As PointF
         Dim PointF3 As PointF
 
@@ -363,10 +358,10 @@ ChangingScreen:
         If intSrcNo <= 3 Then
             ScrData(intSrcNo).KJTile.Visble = chkKjmapVisible(intSrcNo).Checked
             ScrData(intSrcNo).KJTile.TransparentF = chkKjmapTransparentFlag(intSrcNo).Checked
-            ScrData(intSrcNo).KJTile.AlphaValue = CInt(tracBarKjmap(intSrcNo).Value)
+            ScrData(intSrcNo).KJTile.AlphaValue = tracBarKjmap(intSrcNo).Value
         Else
             ScrData(intSrcNo - 4).BackTile.Visble = chkKjmapVisible(intSrcNo).Checked
-            ScrData(intSrcNo - 4).BackTile.AlphaValue = CInt(tracBarKjmap(intSrcNo).Value)
+            ScrData(intSrcNo - 4).BackTile.AlphaValue = tracBarKjmap(intSrcNo).Value
             ' From here on the box number becomes the screen index, so the redraw targets the
             ' right picture box.
             intSrcNo = intSrcNo - 4
@@ -561,8 +556,7 @@ ChangingScreen:
 
     Private Sub ReadmetxtRToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReadmetxtRToolStripMenuItem.Click
         Try
-            Dim p As System.Diagnostics.Process
-            p = System.Diagnostics.Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "readme.txt"))
+            System.Diagnostics.Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "readme.txt"))
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
@@ -573,7 +567,7 @@ ChangingScreen:
         'スクリーンの枠についての設定（デフォルトは4pixel)
 
         '----------スクリーンの枠を変更した場合
-        Dim Offset As Integer = 4
+        Dim Offset As Integer = Separate_picMapWidth
         ' Each screen layout leaves a 4-pixel gap between screens. With an 800-pixel panel, two
         ' screens are 398 wide and the second starts at 402. CInt rounds halves to even, so with
         ' 801 pixels the width is 398 and the left edge 402.
@@ -743,12 +737,9 @@ ChangingScreen:
 
     Private Sub Form1_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
 
-        Dim x As Integer
-        x = 0
-
     End Sub
 
-    Private Sub chkFirstScreenLink_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuScreenLink_CheckedChanged(sender As Object, e As EventArgs)
         If Me.Tag <> "OFF" Then picMapScreenLink(TabControl.SelectedIndex)
     End Sub
 

@@ -32,8 +32,8 @@ Public Structure strLatLon
     ''' Components are added, e.g. 35°30'36" gives 35 + 0.5 + 0.01 = 35.51.
     ''' </summary>
     Public Sub fromDegreeMinuteSecond(ByVal LatLonDMS As strLatLonDegreeMinuteSecond)
-        Me.Latitude = CSng(LatLonDMS.LatitudeDMS.Degree + LatLonDMS.LatitudeDMS.Minute / 60 + LatLonDMS.LatitudeDMS.Second / CSng(3600))
-        Me.Longitude = CSng(LatLonDMS.LongitudeDMS.Degree + LatLonDMS.LongitudeDMS.Minute / 60 + LatLonDMS.LongitudeDMS.Second / CSng(3600))
+        Me.Latitude = CSng(LatLonDMS.LatitudeDMS.Degree + LatLonDMS.LatitudeDMS.Minute / 60 + LatLonDMS.LatitudeDMS.Second / 3600)
+        Me.Longitude = CSng(LatLonDMS.LongitudeDMS.Degree + LatLonDMS.LongitudeDMS.Minute / 60 + LatLonDMS.LongitudeDMS.Second / 3600)
     End Sub
 
     Public Function toDegreeMinuteSecond() As strLatLonDegreeMinuteSecond
@@ -105,7 +105,7 @@ Public Structure strLatLonBox
 
     Public ReadOnly Property CenterPoint As strLatLon
         Get
-            Return New strLatLon(CSng((Me.SouthEast.Latitude + Me.NorthWest.Latitude) / 2), CSng((Me.SouthEast.Longitude + Me.NorthWest.Longitude) / 2))
+            Return New strLatLon((Me.SouthEast.Latitude + Me.NorthWest.Latitude) / 2, (Me.SouthEast.Longitude + Me.NorthWest.Longitude) / 2)
         End Get
     End Property
     ''' <summary>
@@ -114,12 +114,12 @@ Public Structure strLatLonBox
     ''' </summary>
     Public ReadOnly Property Width
         Get
-            Return CSng(Me.SouthEast.Longitude - Me.NorthWest.Longitude)
+            Return Me.SouthEast.Longitude - Me.NorthWest.Longitude
         End Get
     End Property
     Public ReadOnly Property Height
         Get
-            Return CSng(Math.Abs(Me.SouthEast.Latitude - Me.NorthWest.Latitude))
+            Return Math.Abs(Me.SouthEast.Latitude - Me.NorthWest.Latitude)
         End Get
     End Property
     Public ReadOnly Property NorthEast As strLatLon
@@ -423,9 +423,9 @@ Public Structure Start_End_Time_data
     ''' </summary>
     Public EndTime As strYMD
 
-    Public Sub New(ByVal StartTime As strYMD, ByVal StaEndTimertTime As strYMD)
+    Public Sub New(ByVal StartTime As strYMD, ByVal EndTime As strYMD)
         Me.StartTime = StartTime
-        Me.EndTime = StaEndTimertTime
+        Me.EndTime = EndTime
     End Sub
     Public Sub Reset()
         Call Me.StartTime.Reset()

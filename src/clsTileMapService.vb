@@ -1022,7 +1022,6 @@ Public Class clsTileMapService
 
         For n As Integer = 0 To tilemaps.Count - 1
             Dim tm As strTileMapData_Info = tilemaps.Item(n)
-            Dim tmpUpdate As Boolean = True
             If Array.IndexOf(strlist, tm.ID) = -1 Then
                 strlist(ListTile) = tm.ID
                 outtilemaps(ListTile).ID = tm.ID
@@ -1059,7 +1058,6 @@ Public Class clsTileMapService
 
         ' A URL must end with "/". ZoomLevel & "/" and the tile indices are appended to it
         ' directly, and the cache folder path is taken from it.
-        Dim ChkChaceMode As Boolean = False
         ' When no cache folder is set, nothing is drawn and NoImage is returned.
         If tmpFolderName <> "" Then
             ff = TileMap_Show(TileMap, TranparentF, AlphaValue, Contrast, Brightness, BackImageSpeed) 'タイルマップを表示（キャッシュモード）
@@ -1084,12 +1082,12 @@ Public Class clsTileMapService
             Return TileMapReturnValue.tooMany
         End If
         Dim FileNum As Long
-        Dim Watchize_Data() As Watchize_Data_Info = Nothing
-        Get_TileMap_Image(TileMap, ZoomLevel, ScrLatLonBox, FileNum, Watchize_Data)
+        Dim TileFile_Data() As TileFile_Data_Info = Nothing
+        Get_TileMap_Image(TileMap, ZoomLevel, ScrLatLonBox, FileNum, TileFile_Data)
         If FileNum <= 0 Then Return TileMapReturnValue.NoImage
         Dim ShortageF As Boolean = False
         For i As Integer = 0 To CInt(FileNum) - 1
-            With Watchize_Data(i)
+            With TileFile_Data(i)
                 If .URL = "" Then
                     If Show_Alpha_BackImage(TranparentF, AlphaValue, Contrast, Brightness, .Fname, .LatLonBox) = False Then ShortageF = True
                 Else
@@ -1209,9 +1207,7 @@ Public Class clsTileMapService
     End Function
     'ズームレベルと緯度経度から、タイルの番号を求める
     Private Function Get_TileMap_Image_Code(ByVal ZoomLevel As Integer, ByVal LatLon As strLatLon) As System.Drawing.Point
-        Const r As Single = 6370 '地球の半径（平均）
         Get_TileMap_Image_Code = Nothing
-        Dim l As Double = 2 * Math.PI * r / (2 ^ ZoomLevel) 'タイルマップの１タイルの距離（赤道上）
         ' Latitude ±90 would make the tangent infinite, so it is clamped to ±89.9999 first.
         ' Latitudes above about 85.05° still give rows outside 0 to 2^zoom - 1, and
         ' check_TileMap_XY clamps those.
@@ -1233,7 +1229,7 @@ Public Class clsTileMapService
 
     'キャッシュフォルダ関連//////////////////////////////
 
-    Private Structure Watchize_Data_Info
+    Private Structure TileFile_Data_Info
         ''' <summary>
         ''' One entry per tile: the local cache path, the tile's lat/lon box, and the URL to fetch.
         ''' </summary>
@@ -1242,21 +1238,21 @@ Public Class clsTileMapService
         Dim URL As String
     End Structure
 
-    Private Sub Get_TileMap_Image(ByRef TileMap As strTileMapData_Info, ByVal ZoomLevel As Integer, ByVal ScrLatLonBox As strLatLonBox, ByRef FileNum As Long, ByRef Watchize_Data() As Watchize_Data_Info)
+    Private Sub Get_TileMap_Image(ByRef TileMap As strTileMapData_Info, ByVal ZoomLevel As Integer, ByVal ScrLatLonBox As strLatLonBox, ByRef FileNum As Long, ByRef TileFile_Data() As TileFile_Data_Info)
         Dim ImgStart As Point
         Dim ImgEnd As Point
 
         Dim exp As String
         Dim FileNumCount As Long
-        Dim MRYpath As String
+        Dim TileFolder As String
 
         FileNum = Get_TileMap_Image_Number(ZoomLevel, ScrLatLonBox)
         ImgStart = Get_TileMap_Image_Code(ZoomLevel, ScrLatLonBox.NorthWest)
         ImgEnd = Get_TileMap_Image_Code(ZoomLevel, ScrLatLonBox.SouthEast)
-        ' A negative count leaves Watchize_Data and FileNum as computed and does no work.
+        ' A negative count leaves TileFile_Data and FileNum as computed and does no work.
         If FileNum < 0 Then Exit Sub
         'マップの区画分
-        ReDim Watchize_Data(FileNum)
+        ReDim TileFile_Data(FileNum)
         exp = TileMap.exp
         FileNumCount = 0
         For I As Integer = ImgStart.X To ImgEnd.X
@@ -1276,8 +1272,8 @@ Public Class clsTileMapService
                     YY = JJ
                 End If
                 '相対フォルダ
-                MRYpath = System.IO.Path.Combine(tmpFolderName, Mid(TileMap.URL, InStr(TileMap.URL, "//") + 2).Replace("/", "\"))
-                Dim tupp As String = MRYpath
+                TileFolder = System.IO.Path.Combine(tmpFolderName, Mid(TileMap.URL, InStr(TileMap.URL, "//") + 2).Replace("/", "\"))
+                Dim TilePath As String = TileFolder
                 'キャッシュフォルダ
                 Select Case TileMap.XYZOrder
 
@@ -1286,48 +1282,48 @@ Public Class clsTileMapService
                     ' level except the last index, and the last index becomes the file name. This
                     ' keeps the cache tree in the same order as the server path.
                     Case enmXYZOrder.ZXY
-                        MRYpath = MRYpath & ZoomLevel & "\" & II
-                        ' tupp is the full cache file path for this tile. It is also the key
+                        TileFolder = TileFolder & ZoomLevel & "\" & II
+                        ' TilePath is the full cache file path for this tile. It is also the key
                         ' checked against ErrorFile.
-                        tupp = MRYpath & "\" & YY & exp
+                        TilePath = TileFolder & "\" & YY & exp
                     Case enmXYZOrder.ZYX
-                        MRYpath = MRYpath & ZoomLevel & "\" & YY
-                        tupp = MRYpath & "\" & II & exp
+                        TileFolder = TileFolder & ZoomLevel & "\" & YY
+                        TilePath = TileFolder & "\" & II & exp
                 End Select
                 Dim folder As Boolean
 
 
                 ' The folder's existence is read before it may be created below.
-                folder = System.IO.Directory.Exists(MRYpath)
+                folder = System.IO.Directory.Exists(TileFolder)
                 ' Paths in ErrorFile get no entry at all. A tile whose download failed once is
                 ' therefore not listed again for the life of this object.
-                If ErrorFile.IndexOf(tupp) = -1 Then
+                If ErrorFile.IndexOf(TilePath) = -1 Then
 
 
-                    Call Get_TileMap_IdoKedo(ZoomLevel, T, JJ, Watchize_Data(FileNumCount).LatLonBox)
-                    Watchize_Data(FileNumCount).Fname = tupp
+                    Call Get_TileMap_IdoKedo(ZoomLevel, T, JJ, TileFile_Data(FileNumCount).LatLonBox)
+                    TileFile_Data(FileNumCount).Fname = TilePath
                     ' The URL uses YY, which is flipped when ReverseF is set. The lat/lon box
                     ' above uses JJ, because it is always computed in top-down row numbering.
-                    Watchize_Data(FileNumCount).URL = TileMap.URL & ZoomLevel & "/"
+                    TileFile_Data(FileNumCount).URL = TileMap.URL & ZoomLevel & "/"
                     Select Case TileMap.XYZOrder
                         Case enmXYZOrder.ZXY
-                            Watchize_Data(FileNumCount).URL = Watchize_Data(FileNumCount).URL & II & "/" & YY & exp
+                            TileFile_Data(FileNumCount).URL = TileFile_Data(FileNumCount).URL & II & "/" & YY & exp
                         Case enmXYZOrder.ZYX
-                            Watchize_Data(FileNumCount).URL = Watchize_Data(FileNumCount).URL & YY & "/" & II & exp
+                            TileFile_Data(FileNumCount).URL = TileFile_Data(FileNumCount).URL & YY & "/" & II & exp
                     End Select
 
 
                     If folder Then
-                        If System.IO.File.Exists(tupp) Then
+                        If System.IO.File.Exists(TilePath) Then
                             ' An empty URL marks the tile as already cached, so it needs no
                             ' download. Folder and file existence are both checked because a
                             ' missing folder means the file cannot exist.
-                            Watchize_Data(FileNumCount).URL = ""
+                            TileFile_Data(FileNumCount).URL = ""
                         End If
                     Else
                         ' When the folder is missing it is created here and the URL is kept, so
                         ' the tile is downloaded into it.
-                        clsGeneric.MakeFolder(MRYpath)
+                        clsGeneric.MakeFolder(TileFolder)
                     End If
                     FileNumCount += 1
                 End If
@@ -1343,13 +1339,13 @@ Public Class clsTileMapService
     Private Sub Get_TileMap_IdoKedo(ByVal ZoomLevel As Integer, ByVal X As Integer, ByVal Y As Integer, ByRef TileLatLonBox As strLatLonBox)
         TileLatLonBox.NorthWest.Longitude = CSng((X / (2 ^ ZoomLevel)) * 360 - 180)
         TileLatLonBox.SouthEast.Longitude = CSng(((X + 1) / (2 ^ ZoomLevel)) * 360 - 180)
-        Dim girl As Double
-        ' girl runs from -π at the top row to π at the bottom. Latitude is then 2 * atan(e^-girl)
-        ' in degrees minus 90. For row 0 at zoom 1 that is about 85.05.
-        girl = CDbl((Y / 2 ^ ZoomLevel) * 2 * Math.PI - Math.PI)
-        TileLatLonBox.NorthWest.Latitude = CSng(2 * Math.Atan(Math.Exp(-girl)) * 180 / Math.PI - 90)
-        girl = CDbl((Y + 1) / (2 ^ ZoomLevel) * 2 * Math.PI - Math.PI)
-        TileLatLonBox.SouthEast.Latitude = CSng(2 * Math.Atan(Math.Exp(-girl)) * 180 / Math.PI - 90)
+        Dim mercatorY As Double
+        ' mercatorY runs from -π at the top row to π at the bottom. Latitude is then
+        ' 2 * atan(e^-mercatorY) in degrees minus 90. For row 0 at zoom 1 that is about 85.05.
+        mercatorY = (Y / 2 ^ ZoomLevel) * 2 * Math.PI - Math.PI
+        TileLatLonBox.NorthWest.Latitude = CSng(2 * Math.Atan(Math.Exp(-mercatorY)) * 180 / Math.PI - 90)
+        mercatorY = (Y + 1) / (2 ^ ZoomLevel) * 2 * Math.PI - Math.PI
+        TileLatLonBox.SouthEast.Latitude = CSng(2 * Math.Atan(Math.Exp(-mercatorY)) * 180 / Math.PI - 90)
     End Sub
 
     ''' <summary>

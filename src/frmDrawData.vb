@@ -6,7 +6,7 @@ Public Class frmDrawData
     ''' Only a close with reason None can be cancelled. The flag is cleared at once, so just the
     ''' next such close is stopped.
     ''' </summary>
-    Private Sub frmMark_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmDrawData_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Select Case e.CloseReason
             Case CloseReason.UserClosing
             Case CloseReason.None
@@ -113,10 +113,7 @@ Public Class frmDrawData
         chkFileList.SetItemChecked(pos + 1, Info.Visible)
     End Sub
 
-    Private Sub chkFileList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkFileList.ItemCheck
-
-    End Sub
-    Private Sub chkFileList_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As ItemCheckEventArgs) Handles chkFileList.ItemCheck
+    Private Sub chkFileList_ItemCheck(ByVal sender As System.Object, ByVal e As ItemCheckEventArgs) Handles chkFileList.ItemCheck
         Dim Info As DrawData_Info
         Dim pos As Integer
         ' The row whose check changes, not the selected row: adding a checked row raises ItemCheck too.

@@ -11,7 +11,7 @@ Public Class frmKMZfileOut
     Dim kjdataset As strkjmapDataSetList_info
 
     Dim TileMap As clsTileMapService
-    Private Sub frmMark_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmKMZfileOut_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing through a button's DialogResult arrives with CloseReason.None, so only those
         ' closes can be cancelled here.
         If e.CloseReason = CloseReason.None Then
@@ -41,7 +41,7 @@ Public Class frmKMZfileOut
         ' map, and btnOK_Click depends on this order.
         For i As Integer = 0 To kjdataset.AgeDataSet.Count - 1
             Dim ad_s As strkjmapDataSetAge_Info = CType(kjdataset.AgeDataSet(i), strkjmapDataSetAge_Info)
-            Dim year_string As String = clsGeneric.get_DataYear(ad_s.StartYear, CInt(ad_s.EndYear.ToString))
+            Dim year_string As String = clsGeneric.get_DataYear(ad_s.StartYear, ad_s.EndYear)
             chkDataAge.Items.Add(year_string)
             chkDataAge.SetItemChecked(i, True)
         Next
@@ -158,8 +158,7 @@ Public Class frmKMZfileOut
         frm.printMap(picBox, ScrData, False, "")
         If MsgBox(FN & "を保存しました。ファイルを開きますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Try
-                Dim pr As System.Diagnostics.Process = System.Diagnostics.Process.Start(FN)
-
+                System.Diagnostics.Process.Start(FN)
             Catch ex As Exception
                 MsgBox(ex.Message, vbExclamation)
             End Try

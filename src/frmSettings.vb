@@ -45,9 +45,9 @@ Public Class frmSettings
             .MarkFontSize = CSng(cboMarkFontSize.Text)
 
             If rbAD.Checked Then
-                .EraPrintType = 0
+                .EraPrintType = enmEraPrinting.AD
             Else
-                .EraPrintType = 1
+                .EraPrintType = enmEraPrinting.Japanese
             End If
 
             ' The selected index is saved as the width because the list holds 0 to 5 in order;
@@ -104,7 +104,7 @@ Public Class frmSettings
                 cboMarkFontSize.Text = CStr(.MarkFontSize)
 
                 ' Only 0 means Western years; any other stored value shows the Japanese era.
-                If .EraPrintType = 0 Then
+                If .EraPrintType = enmEraPrinting.AD Then
                     rbAD.Checked = True
                 Else
                     rbJapanese.Checked = True
