@@ -3,7 +3,7 @@ Imports System.IO.Compression
 Imports kjmap3
 
 ''' <summary>
-''' J12 KML/KMZ/GPXの図形、J13 KMZ出力
+''' KML/KMZ/GPXの図形、KMZ出力
 ''' </summary>
 Public Class GraphicsTests
     ' 点（スタイル無し）、線（インラインStyle）、穴あきポリゴン（styleUrl）をフォルダに入れたKML

@@ -1,7 +1,7 @@
 Imports kjmap3
 
 ''' <summary>
-''' J10: marks added, edited and deleted from the right-click menu, jumped to, deleted several at
+''' Marks added, edited and deleted from the right-click menu, jumped to, deleted several at
 ''' once, drawn on the pane and saved to / opened from a .kmk file.
 ''' </summary>
 Public Class MarkTests

@@ -1,6 +1,6 @@
 Imports kjmap3
 
-''' <summary>Legend window, copy / save picture, options, data version check, version dialog (jobs J6, J7, J11, J15-J17).</summary>
+''' <summary>Legend window, copy / save picture, options, data version check, version dialog.</summary>
 Public Class MiscTests
 
     Private Shared Function DataVersion(f As Form1) As Integer

@@ -1,6 +1,6 @@
 Imports kjmap3
 
-''' <summary>View options, place search and altitude (jobs J5, J8, J9).</summary>
+''' <summary>View options, place search and altitude.</summary>
 Public Class OverlayTests
 
     Private Shared Function Scr(f As Form1, n As Integer) As Screen_info

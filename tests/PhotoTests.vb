@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' J14 写真: the photo folder menu, markers, thumbnails, the photo window, the info list and clear.
+''' 写真: the photo folder menu, markers, thumbnails, the photo window, the info list and clear.
 ''' The test JPEGs are made here: a Bitmap saved as JPEG with an Exif APP1 segment written in.
 ''' </summary>
 Public Class PhotoTests

@@ -1,6 +1,6 @@
 Imports kjmap3
 
-''' <summary>Rules the map jobs rest on: projection, screen transform, tile choice, year captions.</summary>
+''' <summary>Rules the map views rest on: projection, screen transform, tile choice, year captions.</summary>
 Public Class SpatialTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports kjmap3
 
-''' <summary>Start, screen layout, pan and zoom, maps per pane, close (jobs J1-J4, J18).</summary>
+''' <summary>Start, screen layout, pan and zoom, maps per pane, close.</summary>
 Public Class StartTests
 
     Private Shared Function Scr(f As Form1, n As Integer) As Screen_info
