@@ -1,7 +1,3 @@
-''' <summary>
-''' Start_Arrow_F and End_Arrow_F are independent, so a line can carry an arrow at either end, both
-''' ends or neither. Type is a plain Integer, and nothing here limits it to the listed 0 to 6.
-''' </summary>
 Public Structure Arrow_Data
     Dim Start_Arrow_F As Boolean
     Dim End_Arrow_F As Boolean

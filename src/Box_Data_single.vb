@@ -2,9 +2,6 @@
 ''' 単精度実数用座標範囲の定義
 ''' </summary>
 Public Structure Box_Data_single
-    ''' <summary>
-    ''' Nothing here keeps left &lt;= right or top &lt;= bottom. A fresh value is all zero.
-    ''' </summary>
     Dim left As Single
     Dim top As Single
     Dim right As Single

@@ -14,7 +14,6 @@ Public Class CheckedListBoxExChangeEventArgs
 
 
     Sub New(n As Integer)
-        ' The size is fixed here. n = 0 gives an empty array.
         ReDim m_ItemCheck(0 To n - 1)
     End Sub
 

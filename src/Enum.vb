@@ -1,7 +1,3 @@
-''' <summary>
-''' A field of this type defaults to Zahyo_System_tokyo (0), not Zahyo_System_No. Likewise, the
-''' enums here with a -1 "none" member default to their 0 member.
-''' </summary>
 Public Enum enmZahyo_System_Info
     Zahyo_System_No = -1
     Zahyo_System_tokyo = 0
@@ -12,9 +8,6 @@ Public Enum enmZahyo_mode_info
     Zahyo_Ido_Keido = 0
     Zahyo_HeimenTyokkaku = 1
 End Enum
-''' <summary>
-''' This enum is stored as Short. A default value is prjSanson, so prjNo has to be set explicitly.
-''' </summary>
 Public Enum enmProjection_Info As Short
     prjNo = -1
     prjSanson = 0
@@ -94,9 +87,6 @@ Public Enum cstRectangle_Cross
     cstEqual = 3
 End Enum
 
-''' <summary>
-''' No member is 0, so a default-initialized field matches neither direction.
-''' </summary>
 Public Enum enmDirection
     Reverse = -1
     Forward = 1
@@ -125,9 +115,6 @@ End Enum
 ''' 水平表示方法を表す.
 ''' </summary>
 Public Enum enmHorizontalAlignment
-    ''' <summary>
-    ''' The values run -1, 0, 1 from left to right, so a default value is Center.
-    ''' </summary>
     Left = -1
     Center = 0
     Right = 1
@@ -137,9 +124,6 @@ End Enum
 ''' 垂直表示方法を表す.
 ''' </summary>
 Public Enum enmVerticalAlignment
-    ''' <summary>
-    ''' The values run -1, 0, 1 from top to bottom, so a default value is Center.
-    ''' </summary>
     Top = -1
     Center = 0
     Bottom = 1
@@ -172,9 +156,6 @@ End Enum
 ''' </summary>
 Public Enum enmLatLonPrintPattern As Integer
     DegreeMinuteSecond = 0
-    ''' <summary>
-    ''' DecimalDegree takes the value 1 implicitly.
-    ''' </summary>
     DecimalDegree
 End Enum
 
@@ -201,9 +182,6 @@ End Enum
 ''' </summary>
 Public Enum enmEraPrinting
     AD = 0
-    ''' <summary>
-    ''' Japanese takes the value 1 implicitly, so a default value is AD.
-    ''' </summary>
     Japanese
 End Enum
 
@@ -211,9 +189,6 @@ End Enum
 ''' Mesh番号を取得可能にする情報
 ''' </summary>
 Public Enum enmMesh_Number
-    ''' <summary>
-    ''' The values rise in declaration order from -1. A default value is mhFirst, not mhNonMesh.
-    ''' </summary>
     mhNonMesh = -1
     mhFirst = 0
     mhSecond = 1

@@ -12,15 +12,8 @@ Public Structure Font_Body_Property
     Dim Underline As Boolean
     Dim Name As String
 
-    ''' <summary>
-    ''' Kakudo is an Integer here, whereas Tile_Mark_Property and Arrow_Data hold Kakudo as Single.
-    ''' </summary>
     Dim Kakudo As Integer
 
-    ''' <summary>
-    ''' FringeF is a separate flag from FringeWidth and FringeColor. A default value has all three
-    ''' as False or zero.
-    ''' </summary>
     Dim FringeF As Boolean
     Dim FringeWidth As Single
     Dim FringeColor As colorARGB

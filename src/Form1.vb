@@ -13,19 +13,10 @@ Partial Public Class Form1
 
     Friend WithEvents mnuPictureVisible As System.Windows.Forms.ToolStripMenuItem
 
-    ''' <summary>
-    ''' Runs as a field initializer while the form is constructed, before InitializeComponent. If
-    ''' the assembly carries no AssemblyTitleAttribute, GetCustomAttribute returns Nothing and
-    ''' reading Title throws, so the form cannot be created. CType is required because Option Strict
-    ''' forbids the implicit narrowing from Attribute.
-    ''' </summary>
     Public AppTitle As String = CType(Attribute.GetCustomAttribute(Reflection.Assembly.GetExecutingAssembly(), _
                                             GetType(Reflection.AssemblyTitleAttribute)) _
                                                     , Reflection.AssemblyTitleAttribute).Title
 
-    ''' <summary>
-    ''' Holds the enum's zero value until first assigned.
-    ''' </summary>
     Private mousePointingSituation As mousePointingSituations
 
     Private mouseDownPosition As Point
@@ -38,21 +29,9 @@ Partial Public Class Form1
 
     Private Dataset_n As Integer  '地図選択番号
 
-    ''' <summary>
-    ''' A VB upper bound of 3 gives four slots, 0 to 3, so index 3 is already covered by this
-    ''' declaration.
-    ''' </summary>
     Private ScrData(3) As Screen_info	'	1	,2	,3 の Index が使用される
 
-    ''' <summary>
-    ''' Declared without a size, this and the other control arrays below are Nothing until ReDim'd
-    ''' or assigned, so indexing them earlier throws.
-    ''' </summary>
     Private picMap() As System.Windows.Forms.PictureBox
-    ''' <summary>
-    ''' Not declared WithEvents, so Handles clauses cannot bind to these timers and their events
-    ''' must be attached with AddHandler.
-    ''' </summary>
     Private Timer() As System.Windows.Forms.Timer
 
 
@@ -73,10 +52,6 @@ Partial Public Class Form1
     Private btnCommenary() As System.Windows.Forms.Button				'地図のコメンタリー表示用ボタン
     Private btnLegend() As System.Windows.Forms.Button					' 地図の凡例表示用ボタン
 
-    ''' <summary>
-    ''' Like the timer array above, these fields are not WithEvents, so any handlers need AddHandler
-    ''' rather than Handles.
-    ''' </summary>
     Private lblFlash As Label
     Private TimeFlash As Timer                   ' フラッシュ用タイマー 2013.02.22
     Private DelayMovePrintTime As Timer 	    '印字の遅延描写タイマー 2013.02.23
@@ -86,9 +61,6 @@ Partial Public Class Form1
 
     Private _tabPageManager As TabPageManager
 
-    ''' <summary>
-    ''' One tile map service instance per form, created at construction.
-    ''' </summary>
     Private TileMap As New clsTileMapService 'タイル地図サービス
 
     ' マウス座標処理 2021/02/09
@@ -116,9 +88,6 @@ Partial Public Class Form1
     '凡例用
     Private DrawDataArrayList As New ArrayList
 
-    ''' <summary>
-    ''' Stays Nothing until assigned, so lookups before that throw.
-    ''' </summary>
     Private kjmapDataSet As System.Collections.Hashtable '凡例判定用データテーブル
 
     ' 写真マーカー
@@ -146,10 +115,6 @@ Partial Public Class Form1
 
     Private picLockF As Boolean = False ' 写真ロックフラグ
 
-    ''' <summary>
-    ''' VB runs field initializers such as AppTitle, TileMap and DrawDataArrayList before this body,
-    ''' so none of them can use controls built by InitializeComponent.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -157,10 +122,7 @@ Partial Public Class Form1
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Try/Finally makes the base Dispose run even if disposing the designer components throws.
         Try
-            ' When disposing is False the call comes from finalization, so the managed components
-            ' are left alone.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If

@@ -12,10 +12,6 @@ Public Structure SolidLine_Data_Info
     Dim Width As Single
 End Structure
 
-''' <summary>
-''' The structures in this file hold colors as colorARGB, unlike LineColorWidth_Info and
-''' PolyColor_Info.
-''' </summary>
 Public Structure Optional_X_Line_Data_info
     Dim Use_F As Boolean
     Dim pattern As enmLineCrossPattern
@@ -26,9 +22,6 @@ Public Structure Optional_X_Line_Data_info
     Dim TileMark As Tile_Mark_Property
 End Structure
 
-''' <summary>
-''' The four flags are independent Booleans, and all of them start False.
-''' </summary>
 Public Structure Parallel_Line_Data_info
     Dim P_Line_f As Boolean
     Dim Interval As Single

@@ -71,8 +71,7 @@ Public Structure Line_Property
     ''' </summary>
     Public ReadOnly Property Check_Line_PrintPattern
         Get
-            ' A parallel line counts only when both P_Line_f and InnerColor_f are set. Or
-            ' evaluates every operand, and the untyped property returns an Object.
+            ' A parallel line counts only when both P_Line_f and InnerColor_f are set.
             If Me.BasicLine.pattern <> enmLinePattern.InVisible Or Me.CrossLine.XLine_f Or (Me.ParallelLine.P_Line_f And Me.ParallelLine.InnerColor_f) Then
                 Return True
             Else

@@ -1,6 +1,3 @@
-''' <summary>
-''' A fresh instance has Mul = 0, not 1, and zero offsets.
-''' </summary>
 Public Structure Magnification
     ''' <summary>
     ''' X方向の移動量

@@ -9,9 +9,6 @@ Public Structure Mark_Info
     Dim name As String
 End Structure
 
-''' <summary>
-''' Tile and WordFont are nested structures, so assigning Mark_Property copies their fields too.
-''' </summary>
 Public Structure Mark_Property
     Dim PrintMark As enmMarkPrintType
     Dim ShapeNumber As Short

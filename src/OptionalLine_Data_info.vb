@@ -1,7 +1,4 @@
 Public Structure OptionalLine_Data_info
-    ''' <summary>
-    ''' Use_F and Print_f are separate flags, and both start False.
-    ''' </summary>
     Dim Use_F As Boolean
     Dim Print_f As Boolean
     Dim Length As Single

@@ -1,9 +1,5 @@
 Public Structure strTileMapData_Info
 
-    ''' <summary>
-    ''' UserWorldFile and its element type are Private, so only members of this structure can read
-    ''' or fill the list.
-    ''' </summary>
     Private UserWorldFile() As UserWorldFileList_Info
 
     Dim Name As String
@@ -16,9 +12,6 @@ Public Structure strTileMapData_Info
     ''' </summary>
     Dim ReverseF As Boolean
 
-    ''' <summary>
-    ''' Nothing here keeps ZoomLevelMin &lt;= zoomLevelMax, or StartYear &lt;= EndYear.
-    ''' </summary>
     Dim ZoomLevelMin As Integer
     Dim zoomLevelMax As Integer
     Dim exp As String
@@ -52,10 +45,6 @@ Public Structure strTileMapData_Info
 End Structure
 
 
-''' <summary>
-''' This holds a full copy of strTileMapData_Info, but copies still share its private UserWorldFile
-''' array.
-''' </summary>
 Public Structure strTileMapViewInfo
     Dim Visible As Boolean
     Dim AlphaValue As Integer

@@ -1,6 +1,3 @@
-''' <summary>
-''' TileMark is nested by value. A default TileCode is Point (0), and BGColFlag starts False.
-''' </summary>
 Public Structure Tile_Property
     Dim TileCode As enmTilePattern
     Dim Line As Line_Property

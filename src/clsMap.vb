@@ -363,7 +363,6 @@ Public Class clsBase
         Tile.BGCOLOR.setColor(Color.White)
     End Function
     Public Shared Function BlancTile()
-        ' The function has no As clause, so it returns Object.
         Dim Tile As Tile_Property = kjmap3.clsBase.Tile
         With Tile
             .TileCode = enmTilePattern.Blank
@@ -408,7 +407,6 @@ Public Class clsGPX
     End Function
     Private Function readGPX(ByVal FileName As String) As Boolean
         Dim xmlRSt As New System.Xml.XmlReaderSettings()
-        ' Starts with room for 101 points. Index 0 to 100 is used before the first growth.
         Dim Data(100) As PointF
         xmlRSt.IgnoreWhitespace = True
         xmlRSt.IgnoreComments = True

@@ -109,8 +109,7 @@ Public Structure strLatLonBox
         End Get
     End Property
     ''' <summary>
-    ''' This is declared without a type, so callers get an Object. Width is signed, while Height
-    ''' ignores the corner order.
+    ''' Width is signed, while Height ignores the corner order.
     ''' </summary>
     Public ReadOnly Property Width
         Get

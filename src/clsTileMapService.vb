@@ -887,8 +887,6 @@ Public Class clsTileMapService
 
 
         Dim df As New tilemapXML_info
-        ' ReDim to Count - 1 gives exactly Count elements, or an empty array when the list is
-        ' empty.
         ReDim df.TileMapData(tilemaps.Count - 1)
         For n As Integer = 0 To tilemaps.Count - 1
             df.TileMapData(n) = tilemaps.Item(n)
@@ -953,10 +951,6 @@ Public Class clsTileMapService
             Return tilemaps.Count
         End Get
     End Property
-    ''' <summary>
-    ''' This is the default property, so obj(n) works. ArrayList.Item throws for n outside 0 to
-    ''' Count - 1, so the Nothing check only covers a stored Nothing.
-    ''' </summary>
     Default Public ReadOnly Property getTileMap(ByVal n As Integer) As strTileMapData_Info
         Get
             Dim tmp As Object = tilemaps.Item(n)
@@ -1011,8 +1005,7 @@ Public Class clsTileMapService
         Return outtilemaps
     End Function
     ''' <summary>
-    ''' With no declared type this returns Object. Each ID is listed once, with the Tag of the first
-    ''' entry that has it.
+    ''' Each ID is listed once, with the Tag of the first entry that has it.
     ''' </summary>
     Public Function getTileMapIDlist()
         Dim outtilemaps(tilemaps.Count - 1) As strID_TagList_info
@@ -1038,9 +1031,6 @@ Public Class clsTileMapService
         End If
         Return outtilemaps
     End Function
-    ''' <summary>
-    ''' OK is 1 and every failure code is negative.
-    ''' </summary>
     Public Enum TileMapReturnValue
         OK = 1
         NoImage = -1

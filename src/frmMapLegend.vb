@@ -57,7 +57,6 @@ Public Class frmMapLegend
     End Function
 
     Private Sub frmMapLegend_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        ' The owner must be a Form1, or this cast throws.
         Dim frm As Form1 = CType(Me.Owner, Form1)
         frm.mnuMapLegend.Checked = False
     End Sub

@@ -2,7 +2,6 @@ Public Class frmVersionInfo
 
     'プログラム名とバージョンを表示する
     Private Sub frmVersionInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' The owner must be a Form1, or this cast throws.
         Dim frm As Form1 = CType(Me.Owner, Form1)
         lblTitle.Text = frm.AppTitle
         lblVersion.Text = "バージョン " & My.Application.Info.Version.ToString

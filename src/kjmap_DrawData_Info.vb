@@ -3,9 +3,6 @@ Public Structure kjmap_DrawData_Info
     Dim description As String
     Dim Folder As String
     Dim shape As enmShape
-    ''' <summary>
-    ''' numofLine is kept apart from linePoint, and nothing here ties it to the array length.
-    ''' </summary>
     Dim numofLine As Integer
     Dim linePoint() As lineCoords_info
     Dim Rect As strLatLonBox

@@ -10,9 +10,6 @@ Public Structure strExifProperty
     Dim Size As Size
     Dim Orientation As Short
 
-    ''' <summary>
-    ''' GPSflag is False by default, and LatLon, Altitude and Direction then hold zeros.
-    ''' </summary>
     Dim GPSflag As Boolean
     ''' <summary>
     ''' Grobal座標

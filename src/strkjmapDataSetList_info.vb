@@ -1,7 +1,3 @@
-''' <summary>
-''' useMapType and AgeDataSet are untyped ArrayLists that start as Nothing, so Add on a fresh
-''' instance throws NullReferenceException.
-''' </summary>
 Public Structure strkjmapDataSetList_info
     Dim name As String
     Dim folderName As String
@@ -24,8 +20,5 @@ Public Structure strkjmapDataSetAge_Info
     Dim StartYear As Integer
     Dim EndYear As Integer
     Dim Scale As String
-    ''' <summary>
-    ''' MapList is an untyped ArrayList that is Nothing until created.
-    ''' </summary>
     Dim MapList As ArrayList
 End Structure

@@ -6,9 +6,6 @@ Public Structure strMapList_Info
     Dim LatLonBox As strLatLonBox
     Dim note As String
 End Structure
-''' <summary>
-''' This pairs an ID with a Tag, the same two fields that strTileMapData_Info carries.
-''' </summary>
 Public Structure strID_TagList_info
     Dim ID As String
     Dim Tag As String
