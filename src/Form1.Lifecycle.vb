@@ -1,7 +1,6 @@
 Imports System.Text.RegularExpressions
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Tag = "OFF"

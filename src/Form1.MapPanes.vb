@@ -1,8 +1,5 @@
 Partial Public Class Form1
 
-    Inherits System.Windows.Forms.Form
-
-
     '***************************************************************************private宣言
 
 

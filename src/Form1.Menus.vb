@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Xml
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private Sub mnuCopy_Click(sender As Object, e As EventArgs) Handles mnuCopy.Click
         'クリップボードへコピー

@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
 #Region "写真"
     Private Sub mnuPicFolder_Click(sender As System.Object, e As System.EventArgs) Handles mnuPicFolder.Click

@@ -1,7 +1,6 @@
 Imports System.Xml
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Returns False only when a folder cannot be created or a required data file is missing and
